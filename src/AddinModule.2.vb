@@ -105,7 +105,7 @@ Partial Public Class AddinModule
             End Try
 
             If olDefaultDeletedItems IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(olDefaultDeletedItems)
+                ReleaseIfComObject(olDefaultDeletedItems)
             End If
 
             GlobalVariables.Session.Logoff()
@@ -141,7 +141,7 @@ Partial Public Class AddinModule
             Dim CurrentVersion As String = ""
             Dim WebVersion As String = ""
             Dim client2 As New System.Net.WebClient
-            WebVersion = client2.DownloadString("https://updates.vendor.example/CheckUpdates1.asp?Value1=&Value2=1&Value3=" & GlobalVariables.GVersionDateString & "&Value4=4")
+            WebVersion = client2.DownloadString(GetSetting(My.Application.Info.AssemblyName, "Options", "UpdateCheckUrl", "https://updates.vendor.example/CheckUpdates1.asp") & "?Value1=&Value2=1&Value3=" & GlobalVariables.GVersionDateString & "&Value4=4")
             CurrentVersion = Mid(WebVersion, InStr(WebVersion, "Version:", CompareMethod.Text) + 8)
 
             If (GlobalVariables.GVersionDateString) < CurrentVersion Then
@@ -152,7 +152,7 @@ Partial Public Class AddinModule
                     Dim FileName As String
                     Dim ReleaseName As String
 
-                    FileDomain = "https://vendor.example/RansomSaverUpdate/"
+                    FileDomain = GetSetting(My.Application.Info.AssemblyName, "Options", "UpdateDownloadUrl", "https://vendor.example/RansomSaverUpdate/")
                     FileName = "setup.exe"
                     ReleaseName = "RansomSaver4Setup(1.7.0).msi"
 
@@ -254,7 +254,7 @@ Partial Public Class AddinModule
         'ExtensionsToScan.txt
         Try
 
-            ostream = New FileStream(GlobalVariables.ProjectPath + "\ExtensionsToScan.txt", System.IO.FileMode.Open)
+            ostream = New FileStream(GlobalVariables.ProjectPath + "/ExtensionsToScan.txt", System.IO.FileMode.Open)
             oreader = New StreamReader(ostream)
             Dim I = 0
             While (oreader.Peek() > -1)
@@ -289,7 +289,7 @@ Partial Public Class AddinModule
         End Try
         Try
             If GlobalVariables.Session IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(GlobalVariables.Session)
+                ReleaseIfComObject(GlobalVariables.Session)
             End If
         Catch ex As Exception
             MsgBox("AM_AdxOutlookAppEvents_Quit - " + ex.Message, 0, "RansomSaver ")
@@ -311,7 +311,7 @@ Partial Public Class AddinModule
         End If
 
         Try
-            Microsoft.Win32.Registry.SetValue("HKEY_Current_User\SOFTWARE\SYNERGY USA LLC\RansomSaver", "Language", AdxCB_Language.Text)
+            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\SYNERGY USA LLC\RansomSaver", "Language", AdxCB_Language.Text)
         Catch ex As Exception
         End Try
 

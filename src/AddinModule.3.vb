@@ -127,9 +127,9 @@ Partial Public Class AddinModule
             ' Each line becomes one lowercase key. Add throws on a duplicate and the inner Catch
             ' drops only that line, so repeated or blank lines after the first are ignored. A
             ' missing file is created empty.
-            If File.Exists(GlobalVariables.ProjectPath & "\whitelist.txt") Then
+            If File.Exists(GlobalVariables.ProjectPath & "/whitelist.txt") Then
                 Dim mystring As String
-                Using sr As StreamReader = New StreamReader(GlobalVariables.ProjectPath & "\whitelist.txt")
+                Using sr As StreamReader = New StreamReader(GlobalVariables.ProjectPath & "/whitelist.txt")
                     Do While sr.Peek() >= 0
                         mystring = sr.ReadLine()
                         Try
@@ -139,7 +139,7 @@ Partial Public Class AddinModule
                     Loop
                 End Using
             Else
-                File.Create(GlobalVariables.ProjectPath & "\whitelist.txt")
+                File.Create(GlobalVariables.ProjectPath & "/whitelist.txt")
             End If
         Catch
         End Try
@@ -148,9 +148,9 @@ Partial Public Class AddinModule
         Try
             ' Same loading rules as the sender whitelist, but the keys go into the domain
             ' dictionary.
-            If File.Exists(GlobalVariables.ProjectPath & "\PhishSaverwhitelist.txt") Then
+            If File.Exists(GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt") Then
                 Dim mystring As String
-                Using sr As StreamReader = New StreamReader(GlobalVariables.ProjectPath & "\PhishSaverwhitelist.txt")
+                Using sr As StreamReader = New StreamReader(GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt")
                     Do While sr.Peek() >= 0
                         mystring = sr.ReadLine()
                         Try
@@ -160,7 +160,7 @@ Partial Public Class AddinModule
                     Loop
                 End Using
             Else
-                File.Create(GlobalVariables.ProjectPath & "\PhishSaverwhitelist.txt")
+                File.Create(GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt")
             End If
         Catch
         End Try
@@ -231,7 +231,7 @@ Partial Public Class AddinModule
             ' selectedLang keeps its previous value. If the key exists without the value, the
             ' empty default is stored. The combo box then shows an empty text and no culture
             ' branch matches.
-            GlobalVariables.selectedLang = Microsoft.Win32.Registry.GetValue("HKEY_Current_User\SOFTWARE\SELRAFEN\RansomSaver", "Language", "").ToString
+            GlobalVariables.selectedLang = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\SYNERGY USA LLC\RansomSaver", "Language", "").ToString
         Catch ex As Exception
 
         End Try
@@ -437,7 +437,7 @@ theend:
                                 If Not myMail Is Nothing Then
                                     ' Releasing each item right away keeps the number of live
                                     ' Outlook objects low during long scans.
-                                    Marshal.ReleaseComObject(myMail)
+                                    ReleaseIfComObject(myMail)
                                 End If
                             End If
 
@@ -465,13 +465,13 @@ theend:
         End With
 
         If Not myolExp Is Nothing Then
-            Marshal.ReleaseComObject(myolExp)
+            ReleaseIfComObject(myolExp)
         End If
         If Not mys Is Nothing Then
-            Marshal.ReleaseComObject(mys)
+            ReleaseIfComObject(mys)
         End If
         If Not omail Is Nothing Then
-            Marshal.ReleaseComObject(omail)
+            ReleaseIfComObject(omail)
         End If
         If count = 0 Then
             GlobalVariables.ofrmProgress.MetroLabel1.Text = My.Resources.LNoFound
@@ -492,10 +492,10 @@ theend:
     Private Sub ShowLogs()
         If GlobalVariables.GOptionDebugMode = True Then LogDebug("Run AdxRibbonButton2_OnClick")
         Try
-            ' Only the current day's file, Logs\yyyy-MM-dd.txt, is opened; older logs are not
+            ' Only the current day's file, Logs/yyyy-MM-dd.txt, is opened; older logs are not
             ' offered.
-            If System.IO.File.Exists(GlobalVariables.ProjectPath & "Logs\" & Format(Now(), "yyyy-MM-dd") & ".txt") Then
-                Process.Start("notepad.exe", GlobalVariables.ProjectPath & "Logs\" & Format(Now(), "yyyy-MM-dd") & ".txt")
+            If System.IO.File.Exists(GlobalVariables.ProjectPath & "Logs/" & Format(Now(), "yyyy-MM-dd") & ".txt") Then
+                Process.Start("notepad.exe", GlobalVariables.ProjectPath & "Logs/" & Format(Now(), "yyyy-MM-dd") & ".txt")
             Else
                 MsgBox("ShowLogs - " & My.Resources.LLogEmpty, MsgBoxStyle.Information, "RansomWare")
             End If

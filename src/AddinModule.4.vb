@@ -33,10 +33,10 @@ Partial Public Class AddinModule
             Return False
         Finally
             If Not IsNothing(up) Then
-                Marshal.ReleaseComObject(up)
+                ReleaseIfComObject(up)
             End If
             If Not IsNothing(ups) Then
-                Marshal.ReleaseComObject(ups)
+                ReleaseIfComObject(ups)
             End If
         End Try
     End Function
@@ -51,10 +51,10 @@ Partial Public Class AddinModule
 
         Finally
             If Not IsNothing(up) Then
-                Marshal.ReleaseComObject(up)
+                ReleaseIfComObject(up)
             End If
             If Not IsNothing(ups) Then
-                Marshal.ReleaseComObject(ups)
+                ReleaseIfComObject(ups)
             End If
         End Try
     End Sub
@@ -184,10 +184,10 @@ Partial Public Class AddinModule
                         Dim myProp As Outlook.PropertyAccessor = oitem.PropertyAccessor
                         PhishSaverEmailAccountRootFolderName = myProp.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x1035001E").ToString
                         PhishSaverEmailReceivedDate = oitem.ReceivedTime
-                        If myProp IsNot Nothing Then Marshal.ReleaseComObject(myProp)
+                        If myProp IsNot Nothing Then ReleaseIfComObject(myProp)
                         ' Save the Dictionary to a text file
                         Dim LocalAppFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
-                        Dim PhishSaverAppDataFolder As String = System.IO.Path.Combine(LocalAppFolder, "Contoso Ltd\RansomSaver4\PhishSaver\")
+                        Dim PhishSaverAppDataFolder As String = System.IO.Path.Combine(LocalAppFolder, "Contoso Ltd/RansomSaver4/PhishSaver/")
                         Dim PhishSaverDateFormat As String = "yyyy-MMM-d HH.mm"
                         Dim PhishSaverCleanEmailRootFolderName As String = RemoveInvalidFileNameChars(PhishSaverEmailAccountRootFolderName)
                         Dim PhishSaverFileName As String = PhishSaverAppDataFolder & PhishSaverCleanEmailRootFolderName & " " & PhishSaverEmailReceivedDate.ToString(PhishSaverDateFormat) & ".txt"
@@ -210,8 +210,8 @@ Partial Public Class AddinModule
                         save.Close()
                         dict_Phish.Clear()
 AfterPhishSaver:
-                        If olSentFolder IsNot Nothing Then Marshal.ReleaseComObject(olSentFolder)
-                        If olNs IsNot Nothing Then Marshal.ReleaseComObject(olNs)
+                        If olSentFolder IsNot Nothing Then ReleaseIfComObject(olSentFolder)
+                        If olNs IsNot Nothing Then ReleaseIfComObject(olNs)
                     End If
 
 
@@ -231,7 +231,7 @@ AfterPhishSaver:
                     End If
                 End If
                 If oitem2 IsNot Nothing Then
-                    Marshal.ReleaseComObject(oitem2)
+                    ReleaseIfComObject(oitem2)
                 End If
             End If
         Catch ex As Exception
@@ -239,10 +239,10 @@ AfterPhishSaver:
 GetOut:
         GC.Collect()
         If oItemsInSelectedFolder IsNot Nothing Then
-            Marshal.ReleaseComObject(oItemsInSelectedFolder)
+            ReleaseIfComObject(oItemsInSelectedFolder)
         End If
         If oitem IsNot Nothing Then
-            Marshal.ReleaseComObject(oitem)
+            ReleaseIfComObject(oitem)
         End If
 
     End Sub
@@ -447,11 +447,11 @@ GetOut:
                     End Try
                 End If
             End If
-            If rItem IsNot Nothing Then Marshal.ReleaseComObject(rItem)
-            If GlobalVariables.attach IsNot Nothing Then Marshal.ReleaseComObject(GlobalVariables.attach)
+            If rItem IsNot Nothing Then ReleaseIfComObject(rItem)
+            If GlobalVariables.attach IsNot Nothing Then ReleaseIfComObject(GlobalVariables.attach)
         Catch ex As Exception
         End Try
-        If OutlookItem IsNot Nothing Then Marshal.ReleaseComObject(OutlookItem)
+        If OutlookItem IsNot Nothing Then ReleaseIfComObject(OutlookItem)
         Return bSuspectAttachment
     End Function
 

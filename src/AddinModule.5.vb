@@ -118,7 +118,7 @@ Partial Public Class AddinModule
                             ' Runs after the user dismisses either message box, so the tag is
                             ' written for flagged and clean results alike.
                             MarkEmailAsScanned(msg)
-                            If Not msg Is Nothing Then Marshal.ReleaseComObject(msg)
+                            If Not msg Is Nothing Then ReleaseIfComObject(msg)
                         Else
                             MsgBox(My.Resources.LNoAttch & vbNewLine, MsgBoxStyle.Information, "RansomSaver")
                         End If
@@ -136,9 +136,9 @@ Partial Public Class AddinModule
         End If
         ' These releases run whether or not the Try above caught an exception. newMail is never
         ' assigned here, so its release is skipped.
-        If Not actxplr Is Nothing Then Marshal.ReleaseComObject(actxplr)
-        If Not selection Is Nothing Then Marshal.ReleaseComObject(selection)
-        If Not newMail Is Nothing Then Marshal.ReleaseComObject(newMail)
+        If Not actxplr Is Nothing Then ReleaseIfComObject(actxplr)
+        If Not selection Is Nothing Then ReleaseIfComObject(selection)
+        If Not newMail Is Nothing Then ReleaseIfComObject(newMail)
     End Sub
 
     Private Sub AdxRibbonForwardEmailForInspection_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles AdxRibbonForwardEmailForInspection.OnClick
@@ -182,14 +182,14 @@ Partial Public Class AddinModule
                                     ' without the attachment.
                                     MessageBox.Show("ForwardEmailForInspection - " & ex.Message, "RansomSaver ")
                                 Finally
-                                    If Not IsNothing(objAttachment) Then Marshal.ReleaseComObject(objAttachment)
-                                    If Not IsNothing(Attachs) Then Marshal.ReleaseComObject(Attachs)
+                                    If Not IsNothing(objAttachment) Then ReleaseIfComObject(objAttachment)
+                                    If Not IsNothing(Attachs) Then ReleaseIfComObject(Attachs)
                                 End Try
                                 ' Display(True) is modal, so the releases below wait until the
                                 ' user closes the compose window.
                                 MyNewMail.Display(True)
-                                If Not MyNewMail Is Nothing Then Marshal.ReleaseComObject(MyNewMail)
-                                If Not msg Is Nothing Then Marshal.ReleaseComObject(msg)
+                                If Not MyNewMail Is Nothing Then ReleaseIfComObject(MyNewMail)
+                                If Not msg Is Nothing Then ReleaseIfComObject(msg)
                             End If
 
                             GC.Collect()
@@ -207,9 +207,9 @@ Partial Public Class AddinModule
                 MsgBox("AM_ForwardEmailForInspection - " & ex.Message, MsgBoxStyle.Critical, "RansomSaver")
             End Try
         End If
-        If Not actxplr Is Nothing Then Marshal.ReleaseComObject(actxplr)
-        If Not selection Is Nothing Then Marshal.ReleaseComObject(selection)
-        If Not newMail Is Nothing Then Marshal.ReleaseComObject(newMail)
+        If Not actxplr Is Nothing Then ReleaseIfComObject(actxplr)
+        If Not selection Is Nothing Then ReleaseIfComObject(selection)
+        If Not newMail Is Nothing Then ReleaseIfComObject(newMail)
     End Sub
 
     Private Sub AdxRibbonButton4_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles AdxRibbonButton4.OnClick
@@ -322,7 +322,7 @@ Partial Public Class AddinModule
                                             ' file is reread and rewritten for each new address,
                                             ' keeping file and dictionary in step.
                                             Dict_emails.Add(EmailAddress.ToLower, True)
-                                            Dim listPath As String = GlobalVariables.ProjectPath & "\whitelist.txt"
+                                            Dim listPath As String = GlobalVariables.ProjectPath & "/whitelist.txt"
                                             Dim list As New List(Of String)
                                             list.AddRange(System.IO.File.ReadAllLines(listPath))
                                             list.Add(EmailAddress.ToLower)
@@ -344,7 +344,7 @@ Partial Public Class AddinModule
                                             Else
                                                 Dict_PhishSaverEmailDomains.Add(strEmailDomain.ToLower, True)
                                                 Dim listPath21 As String
-                                                listPath21 = GlobalVariables.ProjectPath & "\PhishSaverwhitelist.txt"
+                                                listPath21 = GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt"
                                                 Dim list21 As New List(Of String)
                                                 list21.AddRange(System.IO.File.ReadAllLines(listPath21))
                                                 list21.Add(strEmailDomain.ToLower)
@@ -367,11 +367,11 @@ Partial Public Class AddinModule
                 Cursor.Current = Cursors.Default
                 MessageBox.Show("WhitelistSent - " & ex.Message, "RansomSaver")
             Finally
-                If Not recip Is Nothing Then Marshal.ReleaseComObject(recip)
-                If Not MI Is Nothing Then Marshal.ReleaseComObject(MI)
-                If Not items Is Nothing Then Marshal.ReleaseComObject(items)
-                If Not fldr Is Nothing Then Marshal.ReleaseComObject(fldr)
-                If Not outlookNs Is Nothing Then Marshal.ReleaseComObject(outlookNs)
+                If Not recip Is Nothing Then ReleaseIfComObject(recip)
+                If Not MI Is Nothing Then ReleaseIfComObject(MI)
+                If Not items Is Nothing Then ReleaseIfComObject(items)
+                If Not fldr Is Nothing Then ReleaseIfComObject(fldr)
+                If Not outlookNs Is Nothing Then ReleaseIfComObject(outlookNs)
                 Cursor.Current = Cursors.Default
             End Try
             Cursor.Current = Cursors.Default
@@ -414,8 +414,8 @@ Partial Public Class AddinModule
         Catch ex As Exception
 
         Finally
-            If Not IsNothing(umo) Then Marshal.ReleaseComObject(umo)
-            If Not IsNothing(outlookUserProp) Then Marshal.ReleaseComObject(outlookUserProp)
+            If Not IsNothing(umo) Then ReleaseIfComObject(umo)
+            If Not IsNothing(outlookUserProp) Then ReleaseIfComObject(outlookUserProp)
         End Try
     End Sub
     ''' <summary>
@@ -442,8 +442,8 @@ Partial Public Class AddinModule
         Finally
             ' This Finally runs after each Return above, so both COM objects are released on every
             ' path.
-            If Not IsNothing(aUserProp) Then Marshal.ReleaseComObject(aUserProp)
-            If Not IsNothing(UPs) Then Marshal.ReleaseComObject(UPs)
+            If Not IsNothing(aUserProp) Then ReleaseIfComObject(aUserProp)
+            If Not IsNothing(UPs) Then ReleaseIfComObject(UPs)
         End Try
     End Function
 
@@ -481,7 +481,7 @@ Partial Public Class AddinModule
                                 Else
                                     Dict_PhishSaverEmailDomains.Add(strDomain.ToLower, True)
                                     Dim listPath21 As String
-                                    listPath21 = GlobalVariables.ProjectPath & "\PhishSaverwhitelist.txt"
+                                    listPath21 = GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt"
                                     Dim list21 As New List(Of String)
                                     list21.AddRange(System.IO.File.ReadAllLines(listPath21))
                                     list21.Add(strDomain.ToLower)
@@ -490,17 +490,17 @@ Partial Public Class AddinModule
                                 End If
                                 ' Each recipient and mail item is released inside the loop rather
                                 ' than only at the end.
-                                Marshal.ReleaseComObject(recip)
+                                ReleaseIfComObject(recip)
                             Next
                         End If
-                        If Not MI Is Nothing Then Marshal.ReleaseComObject(MI)
+                        If Not MI Is Nothing Then ReleaseIfComObject(MI)
                     Next
                     MessageBox.Show(My.Resources.LNewDomWhL & DomWhiteListCount.ToString, "RansomSaver")
                 End If
             Finally
-                If Not items Is Nothing Then Marshal.ReleaseComObject(items)
-                If Not fldr Is Nothing Then Marshal.ReleaseComObject(fldr)
-                If Not outlookNs Is Nothing Then Marshal.ReleaseComObject(outlookNs)
+                If Not items Is Nothing Then ReleaseIfComObject(items)
+                If Not fldr Is Nothing Then ReleaseIfComObject(fldr)
+                If Not outlookNs Is Nothing Then ReleaseIfComObject(outlookNs)
                 Cursor.Current = Cursors.Default
             End Try
             Cursor.Current = Cursors.Default

@@ -37,26 +37,26 @@ Partial Public Class AddinModule
                             MessageBox.Show(omailItemAddress.ToLower & My.Resources.Resources.LAlreadyScanned, "RansomSaver")
                         Else
                             Dict_emails.Add(omailItemAddress.ToLower, True)
-                            Dim FileName As String = ProjectPath & "\" & "whitelist.txt"
+                            Dim FileName As String = ProjectPath & "/" & "whitelist.txt"
                             Dim lines As New List(Of String)
                             lines.AddRange(System.IO.File.ReadAllLines(FileName))
                             lines.Add(omailItemAddress.ToLower)
                             System.IO.File.WriteAllLines(FileName, lines.ToArray())
                         End If
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(selectedItems.Item(i))
+                        ReleaseIfComObject(selectedItems.Item(i))
                     End If
                 End If
             Next
             ' objMailItem refers only to the last mail item seen. Releasing it and the objects
             ' below drops the add-in's references so Outlook can free them.
             If objMailItem IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objMailItem)
+                ReleaseIfComObject(objMailItem)
             End If
             If selectedItems IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(selectedItems)
+                ReleaseIfComObject(selectedItems)
             End If
             If objExp IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objExp)
+                ReleaseIfComObject(objExp)
             End If
 
         Catch ex As Exception
@@ -108,26 +108,26 @@ Partial Public Class AddinModule
                                 ' file is read and written back, and it must already exist or
                                 ' ReadAllLines throws.
                                 Dict_PhishSaverEmailDomains.Add(senderdomain.ToLower, True)
-                                Dim FileName As String = ProjectPath & "\" & "PhishSaverwhitelist.txt"
+                                Dim FileName As String = ProjectPath & "/" & "PhishSaverwhitelist.txt"
                                 Dim lines As New List(Of String)
                                 lines.AddRange(System.IO.File.ReadAllLines(FileName))
                                 lines.Add(senderdomain.ToLower)
                                 System.IO.File.WriteAllLines(FileName, lines.ToArray())
                             End If
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(selectedItems.Item(i))
+                            ReleaseIfComObject(selectedItems.Item(i))
                         End If
 
                     End If
                 End If
             Next
             If objMailItem IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objMailItem)
+                ReleaseIfComObject(objMailItem)
             End If
             If selectedItems IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(selectedItems)
+                ReleaseIfComObject(selectedItems)
             End If
             If objExp IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objExp)
+                ReleaseIfComObject(objExp)
             End If
 
         Catch ex As Exception
@@ -163,12 +163,12 @@ Partial Public Class AddinModule
                 Dim MailPropertyAccessor As Outlook.PropertyAccessor = SelectedMail.PropertyAccessor
                 MessageID = MailPropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x1035001E").ToString
                 ReceivedTime = SelectedMail.ReceivedTime
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(MailPropertyAccessor)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(SelectedMail)
+                ReleaseIfComObject(MailPropertyAccessor)
+                ReleaseIfComObject(SelectedMail)
 
                 'Find .txt file
                 Dim myDocumentsLocation As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
-                Dim FilePath As String = IO.Path.Combine(myDocumentsLocation, "SyraNix llc\RansomSaver4\PhishSaver\")
+                Dim FilePath As String = IO.Path.Combine(myDocumentsLocation, "Contoso Ltd/RansomSaver4/PhishSaver/")
                 ' "MMM" gives a month abbreviation from the current culture, which the language
                 ' box changes, so the file name looked for depends on the chosen language. A dot
                 ' separates hour and minute because Windows file names cannot hold a colon.
@@ -375,7 +375,7 @@ Partial Public Class AddinModule
                 Catch ex As Exception
                     MessageBox.Show("AM_ShowHiddenLinks - " & ex.Message)
                 End Try
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(SelectedMail)
+                ReleaseIfComObject(SelectedMail)
             End If
 
         Catch ex As Exception

@@ -34,8 +34,8 @@ Public Class GlobalVariables
     Public Shared PhishSaverExcludedDomains As New System.Collections.Generic.Dictionary(Of String, Boolean)
     Public Shared selectedLang As String
     ''' <summary>
-    ''' Set by UpdateProjectPath and always ends with a backslash. Call UpdateProjectPath before any
-    ''' logging, since the log paths are built from this value.
+    ''' Set by UpdateProjectPath to the dll's folder, always ending with a path separator. Call
+    ''' UpdateProjectPath before any logging, since the log paths are built from this value.
     ''' </summary>
     Public Shared ProjectPath As String
     Public Shared notifyIcon1 As System.Windows.Forms.NotifyIcon

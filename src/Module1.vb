@@ -11,11 +11,11 @@ Module Module1
     End Sub
 
     ''' <summary>
-    ''' Appends to one file per day, Logs\yyyy-MM-dd.txt under ProjectPath. File.AppendText throws
+    ''' Appends to one file per day, Logs/yyyy-MM-dd.txt under ProjectPath. File.AppendText throws
     ''' if the Logs folder does not exist, and the exception is not caught here.
     ''' </summary>
     Friend Sub LogIncident(ByVal pMessage As String)
-        Using w As StreamWriter = File.AppendText(GlobalVariables.ProjectPath + "Logs\" + Format(Now(), "yyyy-MM-dd") + ".txt")
+        Using w As StreamWriter = File.AppendText(GlobalVariables.ProjectPath + "Logs/" + Format(Now(), "yyyy-MM-dd") + ".txt")
             ' Every entry starts with the caller context in GCalledFromActionsStr, so set that
             ' before logging.
             LogInner(GlobalVariables.GCalledFromActionsStr + " " + pMessage, w)
@@ -178,12 +178,19 @@ Module Module1
 
     End Function
 
+    ''' <summary>
+    ''' Releases an object that Outlook or Redemption handed over. Only a COM object can be released;
+    ''' any other object is left to the garbage collector.
+    ''' </summary>
+    Friend Sub ReleaseIfComObject(ByVal o As Object)
+        If Runtime.InteropServices.Marshal.IsComObject(o) Then Runtime.InteropServices.Marshal.ReleaseComObject(o)
+    End Sub
+
     Friend Sub UpdateProjectPath()
 
         Dim x As Long = InStrRev(System.Reflection.Assembly.GetExecutingAssembly.CodeBase, "/", -1, CompareMethod.Text)
         GlobalVariables.ProjectPath = Mid(Reflection.Assembly.GetExecutingAssembly.CodeBase, 1, x)
-        GlobalVariables.ProjectPath = GlobalVariables.ProjectPath.Substring(8).ToString()
-        GlobalVariables.ProjectPath = GlobalVariables.ProjectPath.Replace("/", "\")
+        GlobalVariables.ProjectPath = New Uri(GlobalVariables.ProjectPath).LocalPath
 
     End Sub
     ''' <summary>

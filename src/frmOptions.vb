@@ -28,10 +28,10 @@ Public Class frmOptions
             If (olmailitem IsNot Nothing) Then
                 ' Both COM references are released explicitly so Outlook does not hold the draft
                 ' item until garbage collection.
-                Runtime.InteropServices.Marshal.ReleaseComObject(olmailitem)
+                ReleaseIfComObject(olmailitem)
             End If
             If (oattachments IsNot Nothing) Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(oattachments)
+                ReleaseIfComObject(oattachments)
             End If
 
             MsgBox("A sample email containing a harmless/safe attachment, that can trigger RansomSaver was created." & Microsoft.VisualBasic.vbCrLf & Microsoft.VisualBasic.vbCrLf & "Check you Outlook Drafts folder. Click on the email with subject 'This is a harmless/safe email...' to watch it move to folder 'RansomSaver' under 'Deleted Items'" & Microsoft.VisualBasic.vbCrLf & Microsoft.VisualBasic.vbCrLf &

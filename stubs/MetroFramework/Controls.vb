@@ -1,0 +1,86 @@
+' Stand-in for MetroFramework, not the real library.
+
+Namespace Controls
+    Public Class MetroButton
+        Inherits Button
+    End Class
+
+    ''' <summary>
+    ''' Text that acts as a link: a hand cursor and a Click event. It is a Label rather than a
+    ''' Button because Mono drew no text in frmOptions' 20-pixel-high link when it was a Button.
+    ''' </summary>
+    Public Class MetroLink
+        Inherits Label
+
+        Private _theme As MetroThemeStyle = MetroThemeStyle.Default
+
+        Public Sub New()
+            Cursor = Cursors.Hand
+        End Sub
+
+        Public Property Theme As MetroThemeStyle
+            Get
+                Return _theme
+            End Get
+            Set(value As MetroThemeStyle)
+                _theme = value
+                ApplyTheme(Me, value)
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A check box drawn as a push toggle whose text reads "On" or "Off".</summary>
+    Public Class MetroToggle
+        Inherits CheckBox
+
+        Private _theme As MetroThemeStyle = MetroThemeStyle.Default
+
+        Public Sub New()
+            Appearance = Appearance.Button
+            Text = "Off"
+        End Sub
+
+        Public Property Theme As MetroThemeStyle
+            Get
+                Return _theme
+            End Get
+            Set(value As MetroThemeStyle)
+                _theme = value
+                ApplyTheme(Me, value)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnCheckedChanged(e As EventArgs)
+            If Checked Then
+                Text = "On"
+            Else
+                Text = "Off"
+            End If
+            MyBase.OnCheckedChanged(e)
+        End Sub
+    End Class
+
+    Public Class MetroLabel
+        Inherits Label
+
+        Private _theme As MetroThemeStyle = MetroThemeStyle.Default
+
+        Public Property Theme As MetroThemeStyle
+            Get
+                Return _theme
+            End Get
+            Set(value As MetroThemeStyle)
+                _theme = value
+                ApplyTheme(Me, value)
+            End Set
+        End Property
+    End Class
+
+    Public Class MetroTextBox
+        Inherits TextBox
+    End Class
+
+    Public Class MetroProgressBar
+        Inherits ProgressBar
+    End Class
+End Namespace
