@@ -6,9 +6,17 @@ Module Program
             Console.Error.WriteLine("usage: mono Outlook.exe MAIL-STORE-FOLDER")
             Return 2
         End If
-        Application.EnableVisualStyles()
-        Dim window As New ExplorerWindow(New Outlook.Application(args(0)))
-        If Not window.HasShutDown Then Application.Run(window)
+        ' Outlook is not a managed program, so an add-in finds no managed entry assembly and is its own
+        ' application (My.Application.Info names the add-in): the window runs in a domain without one.
+        Dim domain = AppDomain.CreateDomain("Outlook", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        domain.SetData("store", args(0))
+        domain.DoCallBack(AddressOf Run)
         Return 0
     End Function
+
+    Private Sub Run()
+        Application.EnableVisualStyles()
+        Dim window As New ExplorerWindow(New Outlook.Application(CStr(AppDomain.CurrentDomain.GetData("store"))))
+        If Not window.HasShutDown Then Application.Run(window)
+    End Sub
 End Module

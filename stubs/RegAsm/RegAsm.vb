@@ -2,8 +2,9 @@
 ' ComUnregisterFunction methods) with their type, which is the part of regasm's work that registers an add-in.
 Module RegAsm
     Function Main(args As String()) As Integer
-        Dim unregister = args.Any(Function(a) a.Equals("/u", StringComparison.OrdinalIgnoreCase) OrElse a.Equals("/unregister", StringComparison.OrdinalIgnoreCase))
-        Dim paths = args.Where(Function(a) Not a.StartsWith("/")).ToList()
+        Dim options = {"/u", "/unregister"}
+        Dim unregister = args.Any(Function(a) options.Contains(a.ToLower()))
+        Dim paths = args.Where(Function(a) Not options.Contains(a.ToLower())).ToList()
         If paths.Count <> 1 Then
             Console.Error.WriteLine("usage: mono RegAsm.exe [/u] ASSEMBLY.dll")
             Return 2
