@@ -139,7 +139,7 @@ Partial Public Class AddinModule
                     Loop
                 End Using
             Else
-                File.Create(GlobalVariables.ProjectPath & "/whitelist.txt")
+                File.Create(GlobalVariables.ProjectPath & "/whitelist.txt").Close()
             End If
         Catch
         End Try
@@ -160,7 +160,7 @@ Partial Public Class AddinModule
                     Loop
                 End Using
             Else
-                File.Create(GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt")
+                File.Create(GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt").Close()
             End If
         Catch
         End Try

@@ -388,8 +388,8 @@ Partial Public Class AddinModule
         If URL.Contains("//") Then
             Dim arr As String() = URL.Split("/"c)
             Dim MyLastNum As Integer = arr(2).LastIndexOf("."c)
-            For i = MyLastNum - 1 To 0 Step -1
-                If arr(2)(i) = "." Then
+            For i = MyLastNum - 1 To -1 Step -1
+                If i = -1 OrElse arr(2)(i) = "." Then
                     DomainName = arr(2).Substring(i + 1, arr(2).Count - (i + 1))
                     Exit For
                 End If

@@ -36,7 +36,6 @@ Public Class Harness
         If Directory.Exists(AddinFolder & "Logs") Then Directory.Delete(AddinFolder & "Logs", True)
         If Directory.Exists(PhishSaverFolder) Then Directory.Delete(PhishSaverFolder, True)
         SaveSetting(App, "Options", "SkipUpdates", "True")
-        Environment.SetEnvironmentVariable("PATH", AddinFolder & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Directory.CreateDirectory(Store)
         NewProcess()
         Ticker.Start()
@@ -114,7 +113,7 @@ Public Class Harness
     End Function
 
     Public Function Quarantined(subject As String) As Boolean
-        Return File.Exists(Path.Combine(Store, "Deleted Items", "RansomSaver", subject & ".eml"))
+        Return Directory.GetFiles(Path.Combine(Store, "Deleted Items", "RansomSaver"), "*.eml").Any(Function(file) MimeMessage.Load(file).Subject = subject)
     End Function
 
     Public Sub OpenFolder(name As String)
@@ -132,6 +131,7 @@ Public Class Harness
 
     ''' <summary>Selects the mails of the current folder with these subjects, as clicks in the mail list do.</summary>
     Public Sub SelectMails(ParamArray subjects As String())
+        Window.Mails.SelectedItems.Clear()
         For Each row As ListViewItem In Window.Mails.Items
             row.Selected = subjects.Contains(row.SubItems(1).Text)
         Next

@@ -13,6 +13,13 @@ Public Class JobTests
         End Using
     End Function
 
+    Private Shared ReadOnly Whitelist As String = Harness.AddinFolder & "whitelist.txt"
+    Private Shared ReadOnly PhishSaverWhitelist As String = Harness.AddinFolder & "PhishSaverwhitelist.txt"
+
+    Private Shared Function Text(name As String, Optional culture As String = "") As String
+        Return RansomSaver4.My.Resources.Resources.ResourceManager.GetString(name, New Globalization.CultureInfo(culture))
+    End Function
+
     Public Shared ReadOnly BadZip As (String, Byte())() = {("invoice.zip", Zip("invoice.exe"))}
     Public Shared ReadOnly CleanZip As (String, Byte())() = {("photos.zip", Zip("holiday.jpg"))}
 
@@ -65,8 +72,264 @@ Public Class JobTests
             Dim log = File.ReadAllText(Harness.AddinFolder & "Logs/" & Format(Now, "yyyy-MM-dd") & ".txt")
             Assert.Contains("subject : 'Invoice'", log)
             Assert.Contains(".exe", log)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhishSaverSwitchedOnInOptionsTakesOutLinksToDomainsOutsideItsWhitelist()
+        Using h As New Harness()
+            h.Mail("Inbox", "news@shop.example", "Offer", html:="<html><body><a href=""http://evil.example/win"">Claim your prize</a></body></html>")
+            h.Start()
+            h.Click("Options...")
+            GlobalVariables.ofrmOptions.chkPhishSaver.Checked = True
+            Harness.FormButton(GlobalVariables.ofrmOptions, Text("btnOKOptions")).PerformClick()
+            h.SelectMails("Offer")
+            Assert.DoesNotContain("http://evil.example/win", MimeMessage.Load(Path.Combine(h.Store, "Inbox", "Offer.eml")).HtmlBody)
+            Dim record = Directory.GetFiles(Harness.PhishSaverFolder, "*.txt", SearchOption.AllDirectories).Single()
+            Assert.Contains("http://evil.example/win", File.ReadAllText(record))
+        End Using
+    End Sub
+
+    ''' <summary>The user's part of the progress form: the recheck toggle, then Start.</summary>
+    Private Shared Function StartProgress(recheck As Boolean) As Func(Of Boolean)
+        Return Function()
+                   Dim progress = GlobalVariables.ofrmProgress
+                   If progress Is Nothing OrElse progress.btnCancel.Text <> Text("Lstart") Then Return False
+                   progress.chkScanAgain.Checked = recheck
+                   progress.btnCancel.PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    <Fact>
+    Public Sub CheckCurrentFolderScansTheFolderOnStartAndRechecksScannedMailsWhenAsked()
+        Using h As New Harness()
+            h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:=BadZip)
+            h.Mail("Inbox", "friend@good.example", "Photos", attachments:=CleanZip)
+            Dim scanned = MimeMessage.Load(h.Mail("Inbox", "attacker@bad.example", "Old invoice", attachments:=BadZip))
+            scanned.Headers.Add("RansomSaver", "Scanned")
+            scanned.WriteTo(Path.Combine(h.Store, "Inbox", "Old invoice.eml"))
+            h.Start()
+            h.Steps.Enqueue(StartProgress(recheck:=False))
+            h.Click("Check Current Folder")
+            Assert.True(h.Quarantined("Invoice"))
+            Assert.False(h.Quarantined("Old invoice"))
+            Assert.Equal("1" & Text("LFound"), GlobalVariables.ofrmProgress.MetroLabel1.Text)
+            Assert.Equal(Text("btnCloseProgress"), GlobalVariables.ofrmProgress.btnCancel.Text)
+            h.Steps.Enqueue(StartProgress(recheck:=True))
+            h.Click("Check Current Folder")
+            Assert.True(h.Quarantined("Old invoice"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CheckCurrentFolderStopsWhenStopIsClicked()
+        Using h As New Harness()
+            For i = 1 To 40
+                h.Mail("Inbox", "attacker@bad.example", "Invoice " & i, attachments:=BadZip)
+            Next
+            h.Start()
+            h.Steps.Enqueue(StartProgress(recheck:=False))
+            h.Steps.Enqueue(Function()
+                                GlobalVariables.ofrmProgress.btnCancel.PerformClick()
+                                Return True
+                            End Function)
+            h.Click("Check Current Folder")
+            Assert.InRange(Directory.GetFiles(Path.Combine(h.Store, "Inbox")).Length, 1, 39)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShowIncidentsLogOpensTodaysLogInNotepadOrSaysItIsEmpty()
+        Using h As New Harness()
+            h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:=BadZip)
+            h.Start()
+            h.Click("Show Incidents Log")
+            Assert.Equal({"ShowLogs - " & Text("LLogEmpty")}, h.Shown)
+            h.SelectMails("Invoice")
+            h.Click("Show Incidents Log")
+            Assert.Single(h.Shown)
+            ' The notepad stand-in (run from the working folder) reads the log after the click returns.
+            Threading.Thread.Sleep(2000)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReCheckEmailTellsOfAnEmptyFolderSeveralMailsACleanMailAHitAndANonMailItem()
+        Using h As New Harness()
+            h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:=BadZip)
+            h.Mail("Inbox", "friend@good.example", "Photos", attachments:=CleanZip)
+            h.Start()
+            h.TrayMenu.MenuItems(0).PerformClick()
+            h.OpenFolder("Drafts")
+            h.Click("Re-Check Email")
+            h.OpenFolder("Inbox")
+            h.SelectMails("Invoice", "Photos")
+            h.Click("Re-Check Email")
+            h.SelectMails("Photos")
+            h.Click("Re-Check Email")
+            h.SelectMails("Invoice")
+            h.Click("Re-Check Email")
+            h.Window.OutlookApp.ActiveExplorer().Selection = New Outlook.Selection({New Object()})
+            h.Click("Re-Check Email")
+            Assert.Equal({Text("LSelectAnEmail") & vbNewLine,
+                          Text("LOneEmail") & vbNewLine,
+                          Text("LEmailClean") & vbNewLine & vbNewLine & Text("LForward") & vbNewLine & Text("LForward2"),
+                          Text("LMarkEmail") & vbNewLine & vbNewLine & Text("LMoved"),
+                          Text("LNoAttch") & vbNewLine}, h.Shown)
+            Assert.True(h.Quarantined("Invoice"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ForwardForInspectionShowsANewMailToSupportWithTheSelectedMailAttached()
+        Using h As New Harness()
+            h.Mail("Inbox", "friend@good.example", "Photos", attachments:=CleanZip)
+            h.Start()
+            h.SelectMails("Photos")
+            h.Click("Forward for Inspection")
+            Dim shown = h.Shown.Single()
+            Assert.Contains("To: Support@vendor.example", shown)
+            Assert.Contains("Subject: Please inspect the attached e-mail.", shown)
+            Assert.Contains("Attachments: Suspicious e-mail", shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WhitelistEditorSavesTheListAndAListedSenderIsNoLongerScanned()
+        Using h As New Harness()
+            h.Mail("Inbox", "Friend@Good.example", "Invoice", attachments:=BadZip)
+            h.Start()
+            h.Click("Whitelist")
+            Dim editor = GlobalVariables.ofrmWhitelist
+            editor.Controls.OfType(Of TextBox)().Single().Text = "Friend@Good.example" & vbCrLf & vbCrLf & "friend@good.example"
+            Harness.FormButton(editor, "OK").PerformClick()
+            Assert.False(editor.Visible)
+            Assert.Equal({"friend@good.example"}, File.ReadAllLines(Whitelist))
+            h.SelectMails("Invoice")
+            Assert.False(h.Quarantined("Invoice"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PhishSaverWhitelistEditorFromTheCommandBarSavesTheList()
+        Using h As New Harness()
+            h.Start()
+            Assert.False(h.Window.Ribbon.Controls.OfType(Of Button)().Single(Function(b) b.Text = Text("LAdxRibbonButton5")).Enabled)
+            h.Click("PhishSaver whitelist")
+            Dim editor = GlobalVariables.ofrmPhishSaverWhitelist
+            editor.Controls.OfType(Of TextBox)().Single().Text = "Trusted.example"
+            Harness.FormButton(editor, "OK").PerformClick()
+            Assert.Equal({"trusted.example"}, File.ReadAllLines(PhishSaverWhitelist))
+            Assert.True(GlobalVariables.Dict_PhishSaverEmailDomains.ContainsKey("trusted.example"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WhitelistSentFolderAddsRecipientsAndTheirDomainsLessExcludedOnes()
+        Using h As New Harness()
+            h.Mail("Sent Items", "me@home.example", "Report", recipients:="Bob@Corp.example, carol@gmail.com")
+            h.Start()
+            h.Answers.Enqueue(DialogResult.Yes)
+            h.Click("Whitelist Sent Folder")
+            Assert.Equal(Text("LNewWhL") & "2" & Environment.NewLine & Text("LNewDomWhL") & "1", h.Shown.Last())
+            Assert.Equal({"bob@corp.example", "carol@gmail.com"}, File.ReadAllLines(Whitelist))
+            Assert.Equal({"corp.example"}, File.ReadAllLines(PhishSaverWhitelist))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsLoadsTheTogglesOkSavesThemAndCancelLeavesThem()
+        Using h As New Harness()
+            h.Start()
+            h.Click("Options...")
+            Dim options = GlobalVariables.ofrmOptions
+            Assert.True(options.chkRemoveEmail.Checked)
+            options.chkRemoveAttachment.Checked = True
+            Assert.False(options.chkRemoveEmail.Checked)
+            options.chkNestedZipRar.Checked = False
+            Harness.FormButton(options, Text("btnOKOptions")).PerformClick()
+            Assert.Equal("True", Harness.Setting("DeleteAttachment"))
+            Assert.Equal("False", Harness.Setting("DeleteEmail"))
+            Assert.Equal("False", Harness.Setting("NestedZipRarAsRansomWare"))
+            Assert.True(GlobalVariables.GOptionDeleteAttachment)
+            h.Click("Options...")
+            Assert.True(options.chkRemoveAttachment.Checked)
+            options.chkRemoveEmail.Checked = True
+            Harness.FormButton(options, Text("btnCancelOptions")).PerformClick()
+            Assert.False(options.Visible)
+            Assert.Equal("True", Harness.Setting("DeleteAttachment"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OptionsTestButtonPutsAMailInDraftsThatTheScanQuarantines()
+        Using h As New Harness()
+            h.Start()
+            h.Click("Options...")
+            Harness.FormButton(GlobalVariables.ofrmOptions, Text("btnSendOptions")).PerformClick()
+            Assert.Contains("Drafts", h.Shown.Single())
+            h.OpenFolder("Drafts")
+            h.SelectMails("This is a harmless/safe email to test if RansomSaver works")
+            Assert.True(h.Quarantined("This is a harmless/safe email to test if RansomSaver works"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChosenLanguageChangesTheCaptionsAndComesBackAtTheNextStart()
+        Using h As New Harness()
+            h.Start()
+            h.Window.Ribbon.Controls.OfType(Of ComboBox)().Single().SelectedItem = "French"
+            Assert.Equal(2, h.Window.Ribbon.Controls.OfType(Of Button)().Count(Function(b) b.Text = Text("LAdxRibbonButton1", "fr")))
+            h.Click(Text("LAdxRibbonButton3", "fr"))
+            Assert.Equal(Text("frmOptions", "fr"), GlobalVariables.ofrmOptions.Text)
+            h.Restart()
+            Assert.Equal(Text("LAdxRibbonButton1", "fr"), h.Caption(0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddSenderToWhitelistFromTheMailMenuAddsItOnce()
+        Using h As New Harness()
+            h.Mail("Inbox", "Friend@Good.example", "Hello")
+            h.Start()
+            h.SelectMails("Hello")
+            h.ClickMailMenu("Add sender's email to Whitelist")
+            Assert.Equal({"friend@good.example"}, File.ReadAllLines(Whitelist))
+            h.ClickMailMenu("Add sender's email to Whitelist")
+            Assert.Equal("friend@good.example" & Text("LAlreadyScanned"), h.Shown.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrayMenuPausesAndResumesScanning()
+        Using h As New Harness()
+            h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:=BadZip)
+            h.Start()
+            Dim pause = h.TrayMenu.MenuItems(0)
+            pause.PerformClick()
+            Assert.Equal(Text("LEnScan"), pause.Text)
+            h.SelectMails("Invoice")
+            Assert.False(h.Quarantined("Invoice"))
+            pause.PerformClick()
+            Assert.Equal(Text("LDisScan"), pause.Text)
+            h.SelectMails("Invoice")
+            Assert.True(h.Quarantined("Invoice"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QuitSavesTheCounterAndTheLanguageAndClosesTheForms()
+        Using h As New Harness()
+            h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:=BadZip)
+            h.Start()
+            h.Window.Ribbon.Controls.OfType(Of ComboBox)().Single().SelectedItem = "German"
+            h.SelectMails("Invoice")
+            h.Click(Text("LAdxRibbonButton3", "de"))
             h.Quit()
             Assert.Equal("1", Harness.Setting("MalwareCounter"))
+            Assert.Equal("German", Registry.GetValue("HKEY_CURRENT_USER\" & Harness.LanguageKey, "Language", ""))
+            Assert.Null(GlobalVariables.ofrmOptions)
         End Using
     End Sub
 End Class
