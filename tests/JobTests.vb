@@ -332,4 +332,74 @@ Public Class JobTests
             Assert.Null(GlobalVariables.ofrmOptions)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The stand-in update server of the README, a static file server on this machine, publishing a
+    ''' version, setup.exe and the package; the add-in's two update settings point at it.
+    ''' </summary>
+    Private NotInheritable Class UpdateServer
+        Implements IDisposable
+
+        Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "updates-" & Guid.NewGuid().ToString("N"))
+        Private ReadOnly server As Diagnostics.Process
+
+        Public Sub New(version As String, skipUpdates As String)
+            Directory.CreateDirectory(folder)
+            For Each name In {"setup.exe", "RansomSaver4Setup(1.7.0).msi"}
+                File.Copy(Harness.AddinFolder & name, Path.Combine(folder, name))
+            Next
+            File.WriteAllText(Path.Combine(folder, "CheckUpdates1.asp"), "Version:" & version)
+            Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            listener.Start()
+            Dim port = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+            listener.Stop()
+            server = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("python3", "-m http.server " & port & " --bind 127.0.0.1 --directory """ & folder & """") With {.UseShellExecute = False, .RedirectStandardError = True})
+            For i = 1 To 100
+                Try
+                    Using client As New Net.Sockets.TcpClient("127.0.0.1", port)
+                    End Using
+                    Exit For
+                Catch
+                    Threading.Thread.Sleep(50)
+                End Try
+            Next
+            SaveSetting(Harness.App, "Options", "SkipUpdates", skipUpdates)
+            SaveSetting(Harness.App, "Options", "UpdateCheckUrl", "http://127.0.0.1:" & port & "/CheckUpdates1.asp")
+            SaveSetting(Harness.App, "Options", "UpdateDownloadUrl", "http://127.0.0.1:" & port & "/")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            server.Kill()
+            server.Dispose()
+            If Not File.Exists(Harness.AddinFolder & "setup.exe") Then File.Copy(Path.Combine(folder, "setup.exe"), Harness.AddinFolder & "setup.exe")
+            Directory.Delete(folder, True)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ANewerPublishedVersionIsOfferedAndOnYesDownloadedAndInstalledAndOutlookCloses()
+        Using h As New Harness(), server As New UpdateServer("2099/01/01", "False")
+            h.Answers.Enqueue(DialogResult.Yes)
+            h.Start()
+            Assert.Contains(Text("LLatVer") & "2099-Jan-01", h.Shown.First())
+            Assert.True(h.Window.HasShutDown)
+            Dim log = Harness.AddinFolder & "setup.log"
+            For i = 1 To 100
+                If File.Exists(log) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Contains("RansomSaver4Setup(1.7.0).msi", File.ReadAllText(log))
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("2017/10/18", "False")>
+    <InlineData("2099/01/01", "True")>
+    Public Sub NothingIsOfferedForThePublishedVersionOrWhenUpdatesAreSkipped(version As String, skipUpdates As String)
+        Using h As New Harness(), server As New UpdateServer(version, skipUpdates)
+            h.Start()
+            Assert.Empty(h.Shown)
+            Assert.False(h.Window.HasShutDown)
+        End Using
+    End Sub
 End Class
