@@ -24,13 +24,6 @@ Public Class Attachments
         End Get
     End Property
 
-    ' 1-based.
-    Default Public ReadOnly Property Item(index As Integer) As Attachment
-        Get
-            Return List()(index - 1)
-        End Get
-    End Property
-
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
         Return List().GetEnumerator()
     End Function

@@ -59,25 +59,6 @@ Public Class Folders
         Next
     End Sub
 
-    Public ReadOnly Property Count As Integer
-        Get
-            Return list.Count
-        End Get
-    End Property
-
-    ' A 1-based number or a folder name, as in Outlook.
-    Default Public ReadOnly Property Item(index As Object) As Folder
-        Get
-            If TypeOf index Is String Then
-                For Each f In list
-                    If String.Equals(f.Name, CStr(index), StringComparison.OrdinalIgnoreCase) Then Return f
-                Next
-                Throw New ArgumentException("No such folder: " & index)
-            End If
-            Return list(CInt(index) - 1)
-        End Get
-    End Property
-
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
         Return list.GetEnumerator()
     End Function

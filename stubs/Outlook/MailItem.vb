@@ -138,7 +138,7 @@ Public MustInherit Class _MailItem
     End Sub
 
     ' A body part is an inline text/plain or text/html part; any other part is an attachment.
-    Friend Shared Function IsAttachmentPart(entity As MimeEntity) As Boolean
+    Public Shared Function IsAttachmentPart(entity As MimeEntity) As Boolean
         Return entity.IsAttachment OrElse Not TypeOf entity Is TextPart OrElse Not String.IsNullOrEmpty(CType(entity, TextPart).FileName)
     End Function
 
@@ -189,7 +189,7 @@ Public MustInherit Class _MailItem
     End Sub
 
     ' The multipart that directly holds entity, or Nothing when entity is the body itself.
-    Private Shared Function FindParent(root As MimeEntity, entity As MimeEntity) As Multipart
+    Public Shared Function FindParent(root As MimeEntity, entity As MimeEntity) As Multipart
         Dim multi = TryCast(root, Multipart)
         If multi Is Nothing Then Return Nothing
         If multi.Contains(entity) Then Return multi

@@ -22,37 +22,23 @@ Public Class RDOMail
         Get
             Dim list As New List(Of IRDOAttachment)
             For Each entity In mail.Message.BodyParts
-                Dim text = TryCast(entity, TextPart)
-                If entity.IsAttachment OrElse text Is Nothing OrElse Not String.IsNullOrEmpty(text.FileName) Then
-                    list.Add(New RDOAttachment(mail, entity))
-                End If
+                If Outlook._MailItem.IsAttachmentPart(entity) Then list.Add(New RDOAttachment(mail, entity))
             Next
             Return list
         End Get
     End Property
 
-    ' Moves the .eml into folder (an RDOFolder or an Outlook folder); the MailItem follows it.
+    ' Moves the .eml into the folder; the MailItem follows it.
     Public Sub Move(folder As Object) Implements IRDOMail.Move
-        Dim target As String
-        If TypeOf folder Is RDOFolder Then
-            target = CType(folder, RDOFolder).EntryID
-        ElseIf TypeOf folder Is Outlook.MAPIFolder Then
-            target = CType(folder, Outlook.MAPIFolder).EntryID
-        Else
-            Throw New ArgumentException("Move needs a folder.")
-        End If
-        Dim name = If(mail.FilePath = "", Guid.NewGuid().ToString("N") & ".eml", Path.GetFileName(mail.FilePath))
+        Dim target = CType(folder, RDOFolder).EntryID
+        Dim name = Path.GetFileName(mail.FilePath)
         Dim newPath = Path.Combine(target, name)
         Dim n = 1
         Do While File.Exists(newPath)
             newPath = Path.Combine(target, Path.GetFileNameWithoutExtension(name) & "-" & n & ".eml")
             n += 1
         Loop
-        If mail.FilePath = "" Then
-            mail.Message.WriteTo(newPath)
-        Else
-            File.Move(mail.FilePath, newPath)
-        End If
+        File.Move(mail.FilePath, newPath)
         mail.FilePath = newPath
     End Sub
 
@@ -123,22 +109,11 @@ Public Class RDOAttachment
 
     ' Takes the part out of the message; Save on the mail writes that.
     Public Sub Delete() Implements IRDOAttachment.Delete
-        Dim parent = FindParent(mail.Message.Body)
+        Dim parent = Outlook._MailItem.FindParent(mail.Message.Body, entity)
         If parent IsNot Nothing Then
             parent.Remove(entity)
         ElseIf mail.Message.Body Is entity Then
             mail.Message.Body = New TextPart("plain") With {.Text = ""}
         End If
     End Sub
-
-    Private Function FindParent(root As MimeEntity) As Multipart
-        Dim multi = TryCast(root, Multipart)
-        If multi Is Nothing Then Return Nothing
-        If multi.Contains(entity) Then Return multi
-        For Each child In multi
-            Dim found = FindParent(child)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
 End Class
