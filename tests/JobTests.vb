@@ -1,6 +1,6 @@
 ''' <summary>One test a job of shared/jobs.md, each started as a user starts it in the stand-in Outlook.</summary>
 Public Class JobTests
-    Private Shared Function Zip(ParamArray names As String()) As Byte()
+    Friend Shared Function Zip(ParamArray names As String()) As Byte()
         Using buffer As New MemoryStream()
             Using archive As New IO.Compression.ZipArchive(buffer, IO.Compression.ZipArchiveMode.Create, True)
                 For Each name In names

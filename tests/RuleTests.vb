@@ -2,19 +2,6 @@
 Public Class RuleTests
     Private Shared ReadOnly Latin1 As System.Text.Encoding = System.Text.Encoding.GetEncoding(28591)
 
-    Private Shared Function Zip(ParamArray names As String()) As Byte()
-        Using buffer As New MemoryStream()
-            Using archive As New IO.Compression.ZipArchive(buffer, IO.Compression.ZipArchiveMode.Create, True)
-                For Each name In names
-                    Using writer As New StreamWriter(archive.CreateEntry(name).Open())
-                        writer.Write("content of " & name)
-                    End Using
-                Next
-            End Using
-            Return buffer.ToArray()
-        End Using
-    End Function
-
     ''' <summary>A RAR 4 archive start: marker, archive header, file header, then the ASCII name.</summary>
     Private Shared Function Rar(name As String) As Byte()
         Dim bytes(399) As Byte
@@ -36,7 +23,7 @@ Public Class RuleTests
 
     ''' <summary>"zip:", "rar:" or "7z:" and the names inside; anything else is the file's text.</summary>
     Private Shared Function Content(spec As String) As Byte()
-        If spec.StartsWith("zip:") Then Return Zip(spec.Substring(4).Split(","c))
+        If spec.StartsWith("zip:") Then Return JobTests.Zip(spec.Substring(4).Split(","c))
         If spec.StartsWith("rar:") Then Return Rar(spec.Substring(4))
         If spec.StartsWith("7z:") Then Return SevenZip(spec.Substring(3))
         Return Latin1.GetBytes(spec)
@@ -87,7 +74,7 @@ Public Class RuleTests
     Public Sub AnArchiveInsideAZipQuarantinesOnlyWithTheNestedOption(nested As String, quarantined As Boolean)
         Using h As New Harness()
             SaveSetting(Harness.App, "Options", "NestedZipRarAsRansomWare", nested)
-            h.Mail("Inbox", "sender@mail.example", "Nested", attachments:={("outer.zip", Zip("inner.zip"))})
+            h.Mail("Inbox", "sender@mail.example", "Nested", attachments:={("outer.zip", JobTests.Zip("inner.zip"))})
             h.Start()
             h.SelectMails("Nested")
             Assert.Equal(quarantined, h.Quarantined("Nested"))
@@ -99,7 +86,7 @@ Public Class RuleTests
         Using h As New Harness()
             SaveSetting(Harness.App, "Options", "DeleteAttachment", "True")
             SaveSetting(Harness.App, "Options", "DeleteEmail", "False")
-            Dim eml = h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:={("invoice.zip", Zip("invoice.exe"))})
+            Dim eml = h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:=JobTests.BadZip)
             h.Start()
             h.SelectMails("Invoice")
             Assert.False(h.Quarantined("Invoice"))
@@ -118,7 +105,7 @@ Public Class RuleTests
     Public Sub AWhitelistedSenderAScannedMailAndTheQuarantineAndDeletedItemsAreLeftAlone(folder As String, whitelisted As Boolean, scanned As Boolean)
         Using h As New Harness()
             If whitelisted Then File.WriteAllText(Harness.AddinFolder & "whitelist.txt", "attacker@bad.example" & vbCrLf)
-            Dim eml = h.Mail(folder, "attacker@bad.example", "Invoice", attachments:={("invoice.zip", Zip("invoice.exe"))})
+            Dim eml = h.Mail(folder, "attacker@bad.example", "Invoice", attachments:=JobTests.BadZip)
             If scanned Then
                 Dim message = MimeMessage.Load(eml)
                 message.Headers.Add("RansomSaver", "Scanned")
@@ -137,12 +124,12 @@ Public Class RuleTests
     Public Sub ReturnSearhcableZipPartGivesTheCentralDirectoryAndNothingWithoutItsEndRecord()
         Using h As New Harness()
             h.Start()
-            Dim whole = Latin1.GetString(Zip("invoice.exe"))
+            Dim whole = Latin1.GetString(JobTests.Zip("invoice.exe"))
+            Dim centralDirectory = whole.Substring(whole.IndexOf("PK" & ChrW(1) & ChrW(2)))
             Dim part = h.Addin.ReturnSearhcableZipPart(whole)
-            Assert.Contains("PK" & ChrW(1) & ChrW(2), part)
-            Assert.Contains("invoice.exe", part)
-            Assert.DoesNotContain("PK" & ChrW(3) & ChrW(4), part)
-            Assert.EndsWith(part, whole)
+            Assert.EndsWith(centralDirectory, part)
+            ' Mid counts from 1, so the last character of the file data before it may come along.
+            Assert.InRange(part.Length, centralDirectory.Length, centralDirectory.Length + 1)
             Assert.Equal("", h.Addin.ReturnSearhcableZipPart(whole.Substring(0, whole.IndexOf("PK" & ChrW(5) & ChrW(6)))))
         End Using
     End Sub
