@@ -10,23 +10,11 @@ Namespace Controls
     ''' Button because Mono drew no text in frmOptions' 20-pixel-high link when it was a Button.
     ''' </summary>
     Public Class MetroLink
-        Inherits Label
-
-        Private _theme As MetroThemeStyle = MetroThemeStyle.Default
+        Inherits MetroLabel
 
         Public Sub New()
             Cursor = Cursors.Hand
         End Sub
-
-        Public Property Theme As MetroThemeStyle
-            Get
-                Return _theme
-            End Get
-            Set(value As MetroThemeStyle)
-                _theme = value
-                ApplyTheme(Me, value)
-            End Set
-        End Property
     End Class
 
     ''' <summary>A check box drawn as a push toggle whose text reads "On" or "Off".</summary>

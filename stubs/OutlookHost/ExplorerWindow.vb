@@ -129,22 +129,24 @@ Public Class ExplorerWindow
         If TypeOf control Is ADXRibbonButton Then
             AddHandler item.Click, Sub() Act(AddressOf CType(control, ADXRibbonButton).PerformClick)
         End If
-        refreshes.Add(Sub()
-                          item.Text = control.Caption
-                          item.Enabled = control.Enabled
-                      End Sub)
+        Follow(item, control)
         Return item
     End Function
 
     ''' <summary>A button that shows the caption and state of the add-in's control and runs its click.</summary>
     Private Function Track(button As Button, control As Object, click As Action) As Button
         AddHandler button.Click, Sub() Act(click)
-        refreshes.Add(Sub()
-                          button.Text = control.Caption
-                          button.Enabled = control.Enabled
-                      End Sub)
+        Follow(button, control)
         Return button
     End Function
+
+    ''' <summary>Keeps a shown button or menu item in step with the caption and state of the add-in's control.</summary>
+    Private Sub Follow(shown As Object, control As Object)
+        refreshes.Add(Sub()
+                          shown.Text = control.Caption
+                          shown.Enabled = control.Enabled
+                      End Sub)
+    End Sub
 
     ''' <summary>Runs what the user started, then shows what the add-in changed.</summary>
     Private Sub Act(action As Action)
