@@ -11,6 +11,8 @@ Module Program
         Dim domain = AppDomain.CreateDomain("Outlook", Nothing, AppDomain.CurrentDomain.SetupInformation)
         domain.SetData("store", args(0))
         domain.DoCallBack(AddressOf Run)
+        ' As Outlook's process ends, what the add-in wrote to the registry is kept: Mono saves it when the domain unloads.
+        AppDomain.Unload(domain)
         Return 0
     End Function
 
@@ -18,5 +20,13 @@ Module Program
         Application.EnableVisualStyles()
         Dim window As New ExplorerWindow(New Outlook.Application(CStr(AppDomain.CurrentDomain.GetData("store"))))
         If Not window.HasShutDown Then Application.Run(window)
+        ' Outlook releases its add-ins as it ends, while the display is still there. Mono's NotifyIcon does not
+        ' join the container it is given, so an add-in's tray icon is disposed on its own.
+        For Each addin In window.Addins
+            For Each field In addin.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(NotifyIcon))
+                CType(field.GetValue(addin), NotifyIcon)?.Dispose()
+            Next
+            addin.Dispose()
+        Next
     End Sub
 End Module
