@@ -261,6 +261,8 @@ Partial Public Class AddinModule
         AdxCommandBarButton2.Caption = My.Resources.Resources.LAdxRibbonButton1
         AdxCommandBarButton1.Caption = My.Resources.Resources.LAdxRibbonButton2
         AdxCommandBarButton4.Caption = My.Resources.Resources.LAdxRibbonForwardEmailForInspection
+        AdxCommandBarButton5.Caption = My.Resources.Resources.LAdxRibbonButtonWhiteList
+        adxPhishWhitelist.Caption = My.Resources.Resources.LAdxRibbonButton5
         AdxWhitelistSendFolder.Caption = My.Resources.Resources.LRbnt_WhitelistSendFolder
         AdxCommandBarButton8.Caption = My.Resources.Resources.LAdxRibbonReCheckSingleItem
         AdxCommandBarButton6.Caption = My.Resources.Resources.LAdxRibbonButtonShowHowtiWorks

@@ -215,8 +215,8 @@ Public Class JobTests
     Public Sub PhishSaverWhitelistEditorFromTheCommandBarSavesTheList()
         Using h As New Harness()
             h.Start()
-            Assert.False(h.Window.Ribbon.Controls.OfType(Of Button)().Single(Function(b) b.Text = Text("LAdxRibbonButton5")).Enabled)
-            h.Click("PhishSaver whitelist")
+            Assert.False(h.Window.Ribbon.Controls.OfType(Of Button)().First(Function(b) b.Text = Text("LAdxRibbonButton5")).Enabled)
+            h.Click(Text("LAdxRibbonButton5"), 1)
             Dim editor = GlobalVariables.ofrmPhishSaverWhitelist
             editor.Controls.OfType(Of TextBox)().Single().Text = "Trusted.example"
             Harness.FormButton(editor, "OK").PerformClick()
@@ -280,7 +280,9 @@ Public Class JobTests
         Using h As New Harness()
             h.Start()
             h.Window.Ribbon.Controls.OfType(Of ComboBox)().Single().SelectedItem = "French"
-            Assert.Equal(2, h.Window.Ribbon.Controls.OfType(Of Button)().Count(Function(b) b.Text = Text("LAdxRibbonButton1", "fr")))
+            For Each name In {"LAdxRibbonButton1", "LAdxRibbonButtonWhiteList", "LAdxRibbonButton5"}
+                Assert.Equal(2, h.Window.Ribbon.Controls.OfType(Of Button)().Count(Function(b) b.Text = Text(name, "fr")))
+            Next
             h.Click(Text("LAdxRibbonButton3", "fr"))
             Assert.Equal(Text("frmOptions", "fr"), GlobalVariables.ofrmOptions.Text)
             h.Restart()
