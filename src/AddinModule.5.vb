@@ -103,8 +103,9 @@ Partial Public Class AddinModule
                 Catch
                 End Try
                 ' And evaluates both operands, so the folder's item count is read even when no
-                ' selection was obtained. An empty folder also gets the select-an-email message.
-                If Not selection Is Nothing And actxplr.CurrentFolder.Items.Count <> 0 Then
+                ' selection was obtained. An empty selection or an empty folder also gets the
+                ' select-an-email message.
+                If Not selection Is Nothing AndAlso selection.Count <> 0 And actxplr.CurrentFolder.Items.Count <> 0 Then
                     If selection.Count = 1 Then
                         ' Non-mail items such as meeting requests cast to Nothing and get the
                         ' no-attachment message.
@@ -163,7 +164,7 @@ Partial Public Class AddinModule
                 ' This inner Catch swallows errors silently. The outer handler only reports
                 ' failures from reading the current folder name.
                 Try
-                    If Not selection Is Nothing And actxplr.CurrentFolder.Items.Count <> 0 Then
+                    If Not selection Is Nothing AndAlso selection.Count <> 0 And actxplr.CurrentFolder.Items.Count <> 0 Then
                         If selection.Count = 1 Then
                             Dim msg As Outlook.MailItem = TryCast(selection(1), Outlook.MailItem)
                             If Not msg Is Nothing Then

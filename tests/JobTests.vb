@@ -155,7 +155,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ReCheckEmailTellsOfAnEmptyFolderSeveralMailsACleanMailAHitAndANonMailItem()
+    Public Sub ReCheckEmailTellsOfAnEmptyFolderNoSelectionSeveralMailsACleanMailAHitAndANonMailItem()
         Using h As New Harness()
             h.Mail("Inbox", "attacker@bad.example", "Invoice", attachments:=BadZip)
             h.Mail("Inbox", "friend@good.example", "Photos", attachments:=CleanZip)
@@ -164,6 +164,7 @@ Public Class JobTests
             h.OpenFolder("Drafts")
             h.Click("Re-Check Email")
             h.OpenFolder("Inbox")
+            h.Click("Re-Check Email")
             h.SelectMails("Invoice", "Photos")
             h.Click("Re-Check Email")
             h.SelectMails("Photos")
@@ -173,6 +174,7 @@ Public Class JobTests
             h.Window.OutlookApp.ActiveExplorer().Selection = New Outlook.Selection({New Object()})
             h.Click("Re-Check Email")
             Assert.Equal({Text("LSelectAnEmail") & vbNewLine,
+                          Text("LSelectAnEmail") & vbNewLine,
                           Text("LOneEmail") & vbNewLine,
                           Text("LEmailClean") & vbNewLine & vbNewLine & Text("LForward") & vbNewLine & Text("LForward2"),
                           Text("LMarkEmail") & vbNewLine & vbNewLine & Text("LMoved"),
@@ -182,13 +184,15 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ForwardForInspectionShowsANewMailToSupportWithTheSelectedMailAttached()
+    Public Sub ForwardForInspectionAsksForAMailThenShowsANewMailToSupportWithTheSelectedMailAttached()
         Using h As New Harness()
             h.Mail("Inbox", "friend@good.example", "Photos", attachments:=CleanZip)
             h.Start()
+            h.Click("Forward for Inspection")
             h.SelectMails("Photos")
             h.Click("Forward for Inspection")
-            Dim shown = h.Shown.Single()
+            Assert.Equal(Text("LSelectAnEmail") & vbNewLine, h.Shown(0))
+            Dim shown = h.Shown(1)
             Assert.Contains("To: Support@vendor.example", shown)
             Assert.Contains("Subject: Please inspect the attached e-mail.", shown)
             Assert.Contains("Attachments: Suspicious e-mail", shown)
