@@ -337,7 +337,7 @@ Partial Public Class AddinModule
                                         Dim strDomain As String = EmailAddress.Substring(index + 1, dotindex - 1 - index)
                                         Dim strEmailDomain As String = EmailAddress.Substring(index + 1)
                                         ' Don't save on excluded domain list.
-                                        If PhishSaverExcludedDomains.ContainsKey(strDomain.ToLower) Then
+                                        If PhishSaverExcludedDomains.ContainsKey(strDomain.ToLower) OrElse PhishSaverExcludedDomains.ContainsKey(strDomain.ToLower & ".") Then
                                         Else
                                             ' The exclusion test uses only the first label after
                                             ' the @, while the whitelist stores the full domain.

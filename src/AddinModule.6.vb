@@ -93,7 +93,7 @@ Partial Public Class AddinModule
                             Dim senderdomain As String = omailItemAddress.Substring(fd + 1)
 
                             '------------------ PhishSaver exclusions List -------------------------
-                            If (PhishSaverExcludedDomains.ContainsKey(mydomain.ToLower)) Then
+                            If (PhishSaverExcludedDomains.ContainsKey(mydomain.ToLower) OrElse PhishSaverExcludedDomains.ContainsKey(mydomain.ToLower & ".")) Then
                                 MessageBox.Show(My.Resources.Resources.LCanNotPhWhitel, "RansomSaver")
                                 ' Exit Sub stops processing the remaining selected items and skips
                                 ' the COM releases below.

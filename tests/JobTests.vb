@@ -232,12 +232,12 @@ Public Class JobTests
     <Fact>
     Public Sub WhitelistSentFolderAddsRecipientsAndTheirDomainsLessExcludedOnes()
         Using h As New Harness()
-            h.Mail("Sent Items", "me@home.example", "Report", recipients:="Bob@Corp.example, carol@gmail.com")
+            h.Mail("Sent Items", "me@home.example", "Report", recipients:="Bob@Corp.example, carol@gmail.com, erin@aol.com")
             h.Start()
             h.Answers.Enqueue(DialogResult.Yes)
             h.Click("Whitelist Sent Folder")
-            Assert.Equal(Text("LNewWhL") & "2" & Environment.NewLine & Text("LNewDomWhL") & "1", h.Shown.Last())
-            Assert.Equal({"bob@corp.example", "carol@gmail.com"}, File.ReadAllLines(Whitelist))
+            Assert.Equal(Text("LNewWhL") & "3" & Environment.NewLine & Text("LNewDomWhL") & "1", h.Shown.Last())
+            Assert.Equal({"bob@corp.example", "carol@gmail.com", "erin@aol.com"}, File.ReadAllLines(Whitelist))
             Assert.Equal({"corp.example"}, File.ReadAllLines(PhishSaverWhitelist))
         End Using
     End Sub
