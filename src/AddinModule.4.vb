@@ -363,6 +363,8 @@ GetOut:
 
             '== Now check the stuff in the message body - if allowed
             If bSuspectAttachment = False Then
+                ' No attachment hit: a hit from here on is in the body and names no attachment.
+                GlobalVariables.attach = Nothing
                 If GScanHTMLLinks Then
                     Try
                         Dim body As String = OutlookItem.Body.ToLower
@@ -408,9 +410,12 @@ GetOut:
 
                     End Try
                     Try
-
-                        LogIncident("Folder : " & GFolderNameForLog & " , subject : '" & OutlookItem.Subject & "' contained an attachment : '" & GlobalVariables.attach.FileName & "  , " & ThreatFound)
-                        If GOptionDebugMode Then LogDebug("Folder : " & GFolderNameForLog & " , subject : '" & OutlookItem.Subject & "' contained an attachment : '" & GlobalVariables.attach.FileName & "' that contained a suspicious file")
+                        If GlobalVariables.attach Is Nothing Then
+                            LogIncident("Folder : " & GFolderNameForLog & " , subject : '" & OutlookItem.Subject & "' , " & ThreatFound)
+                        Else
+                            LogIncident("Folder : " & GFolderNameForLog & " , subject : '" & OutlookItem.Subject & "' contained an attachment : '" & GlobalVariables.attach.FileName & "  , " & ThreatFound)
+                            If GOptionDebugMode Then LogDebug("Folder : " & GFolderNameForLog & " , subject : '" & OutlookItem.Subject & "' contained an attachment : '" & GlobalVariables.attach.FileName & "' that contained a suspicious file")
+                        End If
                     Catch ex As Exception
                     End Try
 
@@ -421,6 +426,8 @@ GetOut:
                     End If
                     GMalwareCounter = GMalwareCounter + 1
                     Return bSuspectAttachment
+                ElseIf GOptionDeleteAttachment And GlobalVariables.attach Is Nothing Then
+                    LogIncident("Email in folder : " & GFolderNameForLog & " , with subject : '" & OutlookItem.Subject & "' , " & ThreatFound)
                 ElseIf GOptionDeleteAttachment Then
                     Try
                         If ShowNotify Then

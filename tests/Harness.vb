@@ -13,6 +13,11 @@ Public Class Harness
     Public Const LanguageKey As String = "SOFTWARE\SYNERGY USA LLC\RansomSaver"
     Public Shared ReadOnly AddinFolder As String = Path.GetDirectoryName(New Uri(GetType(AddinModule).Assembly.CodeBase).LocalPath) & Path.DirectorySeparatorChar
     Public Shared ReadOnly PhishSaverFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Contoso Ltd")
+    Public Shared ReadOnly Property TodaysLog As String
+        Get
+            Return AddinFolder & "Logs/" & Format(Now, "yyyy-MM-dd") & ".txt"
+        End Get
+    End Property
     Public ReadOnly Store As String = Path.Combine(Path.GetTempPath(), "store-" & Guid.NewGuid().ToString("N"))
     Public Window As ExplorerWindow
     ''' <summary>The texts of the modal windows answered so far.</summary>

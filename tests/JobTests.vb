@@ -69,7 +69,7 @@ Public Class JobTests
             h.SelectMails("Photos")
             Assert.True(h.Quarantined("Invoice"))
             Assert.Equal("Scanned", MimeMessage.Load(Path.Combine(h.Store, "Inbox", "Photos.eml")).Headers("RansomSaver"))
-            Dim log = File.ReadAllText(Harness.AddinFolder & "Logs/" & Format(Now, "yyyy-MM-dd") & ".txt")
+            Dim log = File.ReadAllText(Harness.TodaysLog)
             Assert.Contains("subject : 'Invoice'", log)
             Assert.Contains(".exe", log)
         End Using

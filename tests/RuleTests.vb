@@ -65,6 +65,7 @@ Public Class RuleTests
             h.Start()
             h.SelectMails("Download")
             Assert.Equal(quarantined, h.Quarantined("Download"))
+            Assert.Equal(quarantined, File.Exists(Harness.TodaysLog) AndAlso File.ReadAllText(Harness.TodaysLog).Contains("subject : 'Download' , Malware found, email contains a dangerous/blocked link"))
         End Using
     End Sub
 
@@ -91,8 +92,22 @@ Public Class RuleTests
             h.SelectMails("Invoice")
             Assert.False(h.Quarantined("Invoice"))
             Assert.Empty(MimeMessage.Load(eml).Attachments)
-            Dim log = File.ReadAllText(Harness.AddinFolder & "Logs/" & Format(Now, "yyyy-MM-dd") & ".txt")
+            Dim log = File.ReadAllText(Harness.TodaysLog)
             Assert.Contains("with subject : 'Invoice' contained an attachment : 'invoice.zip", log)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithTheRemoveAttachmentOptionALinkInTheBodyIsLoggedAndACleanAttachmentKept()
+        Using h As New Harness()
+            SaveSetting(Harness.App, "Options", "ScanHTMLLinks", "True")
+            SaveSetting(Harness.App, "Options", "DeleteAttachment", "True")
+            SaveSetting(Harness.App, "Options", "DeleteEmail", "False")
+            Dim eml = h.Mail("Inbox", "sender@mail.example", "Agenda", text:="Tools at http://bad.example/files/tool.exe", attachments:={("agenda.txt", Content("Monday"))})
+            h.Start()
+            h.SelectMails("Agenda")
+            Assert.Single(MimeMessage.Load(eml).Attachments)
+            Assert.Contains("with subject : 'Agenda' , Malware found, email contains a dangerous/blocked link", File.ReadAllText(Harness.TodaysLog))
         End Using
     End Sub
 
