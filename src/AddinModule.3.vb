@@ -223,8 +223,6 @@ Partial Public Class AddinModule
         Catch
         End Try
 
-        GlobalVariables.PhishSaver = False ' JUST FOR DEBUGGING
-
 
         Try
             ' Registry.GetValue returns Nothing when the key is missing, so ToString throws and

@@ -191,8 +191,6 @@ Public Class frmOptions
                 MsgBox("frmOpt_VisibleChanged - " & ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
             End Try
 
-            ' Whatever is read here is overridden just after this block, so the PhishSaver toggle
-            ' always opens off.
             Try
                 If GetSetting(My.Application.Info.AssemblyName, "Options", "PhishSaver", "") Then
                     chkPhishSaver.CheckState = CheckState.Checked
@@ -202,9 +200,6 @@ Public Class frmOptions
             Catch ex As Exception
                 MsgBox("frmOpt_VisibleChanged - " & ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
             End Try
-
-            ' Always start with PhishSaver disable
-            chkPhishSaver.CheckState = CheckState.Unchecked
         End If ' If ofrmOption.Visible =True
 
 

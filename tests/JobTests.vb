@@ -76,13 +76,16 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub PhishSaverSwitchedOnInOptionsTakesOutLinksToDomainsOutsideItsWhitelist()
+    Public Sub PhishSaverSwitchedOnInOptionsStaysOnAndTakesOutLinksToDomainsOutsideItsWhitelist()
         Using h As New Harness()
             h.Mail("Inbox", "news@shop.example", "Offer", html:="<html><body><a href=""http://evil.example/win"">Claim your prize</a></body></html>")
             h.Start()
             h.Click("Options...")
             GlobalVariables.ofrmOptions.chkPhishSaver.Checked = True
             Harness.FormButton(GlobalVariables.ofrmOptions, Text("btnOKOptions")).PerformClick()
+            h.Restart()
+            h.Click("Options...")
+            Assert.True(GlobalVariables.ofrmOptions.chkPhishSaver.Checked)
             h.SelectMails("Offer")
             Assert.DoesNotContain("http://evil.example/win", MimeMessage.Load(Path.Combine(h.Store, "Inbox", "Offer.eml")).HtmlBody)
             Dim record = Directory.GetFiles(Harness.PhishSaverFolder, "*.txt", SearchOption.AllDirectories).Single()
