@@ -1,8 +1,23 @@
 ' Stand-in for MetroFramework, not the real library.
 
 Namespace Controls
+    ''' <summary>
+    ''' A button that draws itself, as MetroFramework's do: a border and its text centred on one line, in
+    ''' its colours, at whatever size the form gives it (Mono draws no text in a low plain Button). A text
+    ''' wider than the button is drawn in a smaller size of its font, so that it stays whole.
+    ''' </summary>
     Public Class MetroButton
         Inherits Button
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            e.Graphics.Clear(BackColor)
+            ControlPaint.DrawBorder(e.Graphics, ClientRectangle, ForeColor, ButtonBorderStyle.Solid)
+            Dim scale = Math.Min(1.0F, (Width - 4) / CSng(TextRenderer.MeasureText(Text, Font).Width))
+            Using textFont As New Font(Font.FontFamily, Font.Size * scale, Font.Style)
+                TextRenderer.DrawText(e.Graphics, Text, textFont, ClientRectangle, If(Enabled, ForeColor, SystemColors.GrayText),
+                                      TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+            End Using
+        End Sub
     End Class
 
     ''' <summary>
