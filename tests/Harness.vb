@@ -84,10 +84,7 @@ Public Class Harness
 
     Public Sub Quit()
         Window.Close()
-        For Each loaded As AddinModule In Window.Addins
-            loaded.notifyIcon1?.Dispose()
-            loaded.Dispose()
-        Next
+        Window.ReleaseAddins()
         Window.Dispose()
     End Sub
 

@@ -202,6 +202,19 @@ Public Class ExplorerWindow
         Next
     End Sub
 
+    ''' <summary>
+    ''' Outlook releases its add-ins as it ends, while the display is still there. Mono's NotifyIcon does not
+    ''' join the container it is given, so an add-in's tray icon is disposed on its own.
+    ''' </summary>
+    Public Sub ReleaseAddins()
+        For Each addin In Addins
+            For Each field In addin.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(NotifyIcon))
+                CType(field.GetValue(addin), NotifyIcon)?.Dispose()
+            Next
+            addin.Dispose()
+        Next
+    End Sub
+
     Private Sub Quit()
         ShutDown()
         If IsHandleCreated Then Close()

@@ -20,13 +20,6 @@ Module Program
         Application.EnableVisualStyles()
         Dim window As New ExplorerWindow(New Outlook.Application(CStr(AppDomain.CurrentDomain.GetData("store"))))
         If Not window.HasShutDown Then Application.Run(window)
-        ' Outlook releases its add-ins as it ends, while the display is still there. Mono's NotifyIcon does not
-        ' join the container it is given, so an add-in's tray icon is disposed on its own.
-        For Each addin In window.Addins
-            For Each field In addin.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(NotifyIcon))
-                CType(field.GetValue(addin), NotifyIcon)?.Dispose()
-            Next
-            addin.Dispose()
-        Next
+        window.ReleaseAddins()
     End Sub
 End Module
