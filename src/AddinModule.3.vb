@@ -50,7 +50,7 @@ Partial Public Class AddinModule
         Try
             If Len(GetSetting(My.Application.Info.AssemblyName, "Options", "MalwareCounter", "")) = 0 Then
                 SaveSetting(My.Application.Info.AssemblyName, "Options", "MalwareCounter", "0")
-                GlobalVariables.GOptionDebugMode = False
+                GlobalVariables.GMalwareCounter = 0
             ElseIf Len(GetSetting(My.Application.Info.AssemblyName, "Options", "MalwareCounter", "")) > 0 Then
                 ' A value that is not a number makes CLng throw. The outer Catch reports it and
                 ' the stored counter is left as it is.
@@ -307,9 +307,10 @@ Partial Public Class AddinModule
                         ' Convert.ToInt32 returns values above 7FFFFFFF as negative numbers.
                         DecentralDiskFileSize = Convert.ToInt32(HexCentralDiskFileSize, 16)
                         Try
-                            ' Mid counts from 1. A start of zero or below throws and gives an
-                            ' empty result, and a start past the end returns an empty string.
-                            Dim myz As String = Mid(mystring, CInt(DecentralDiskFileSize))
+                            ' The offset counts from 0 and Mid from 1. A start of zero or below
+                            ' throws and gives an empty result, and a start past the end returns
+                            ' an empty string.
+                            Dim myz As String = Mid(mystring, CInt(DecentralDiskFileSize) + 1)
                             myNEWstring = myz
                         Catch exx As Exception
                             myNEWstring = ""

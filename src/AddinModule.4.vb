@@ -44,7 +44,8 @@ Partial Public Class AddinModule
         Dim ups As Outlook.UserProperties = Nothing
         Dim up As Outlook.UserProperty = Nothing
         Try
-            up = email.UserProperties.Add("RansomSaver", Outlook.OlUserPropertyType.olText, False, 1)
+            ups = email.UserProperties
+            up = ups.Add("RansomSaver", Outlook.OlUserPropertyType.olText, False, 1)
             up.Value = "Scanned"
             email.Save()
         Catch ex As Exception
@@ -134,9 +135,9 @@ Partial Public Class AddinModule
 
 
                                         If (node.InnerText.Length > 0 And node.InnerText IsNot Nothing) And CheckForAlphaCharacters(node.InnerText) = True Then
-                                            Dim strOrig As String = node.InnerHtml
+                                            Dim strOrig As String = node.OuterHtml
                                             node.InnerHtml = node.InnerHtml.Replace(node.InnerText, "Link replaced by RansomSaver")
-                                            oitem.HTMLBody = oitem.HTMLBody.Replace(strOrig, node.InnerHtml)
+                                            oitem.HTMLBody = oitem.HTMLBody.Replace(strOrig, node.OuterHtml)
                                         End If
                                         If node.OuterHtml.Contains("http") Then
                                             'delete the link from the email
@@ -373,8 +374,8 @@ GetOut:
                         Dim sfps As Integer = 0
                         Dim sconvert As String = ""
                         If InStr(body, "http", CompareMethod.Text) <> 0 Then
-                            ibeginpos = InStr(body, "http://", CompareMethod.Text)
-                            body = Mid(body, ibeginpos + Len("http://"))
+                            ibeginpos = InStr(body, "://", CompareMethod.Text)
+                            body = Mid(body, ibeginpos + Len("://")).Split()(0)
                             sfps = body.LastIndexOf("/"c)
                             body = Mid(body, sfps + 1)
                             sfps = body.LastIndexOf("."c)
@@ -425,7 +426,6 @@ GetOut:
                         rItem.Delete(1)
                     End If
                     GMalwareCounter = GMalwareCounter + 1
-                    Return bSuspectAttachment
                 ElseIf GOptionDeleteAttachment And GlobalVariables.attach Is Nothing Then
                     LogIncident("Email in folder : " & GFolderNameForLog & " , with subject : '" & OutlookItem.Subject & "' , " & ThreatFound)
                 ElseIf GOptionDeleteAttachment Then

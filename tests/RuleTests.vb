@@ -56,12 +56,13 @@ Public Class RuleTests
     End Sub
 
     <Theory>
-    <InlineData("True", True)>
-    <InlineData("False", False)>
-    Public Sub ALinkToABlockedFileInTheBodyQuarantinesOnlyWhenLinksAreScanned(scanLinks As String, quarantined As Boolean)
+    <InlineData("True", "Your invoice is at https://bad.example/files/invoice.exe and the receipt follows.", True)>
+    <InlineData("False", "Your invoice is at https://bad.example/files/invoice.exe and the receipt follows.", False)>
+    <InlineData("True", "Our news is at http://good.example/news and the old tool is tools/setup.exe", False)>
+    Public Sub ALinkToABlockedFileInTheBodyQuarantinesOnlyWhenLinksAreScanned(scanLinks As String, text As String, quarantined As Boolean)
         Using h As New Harness()
             SaveSetting(Harness.App, "Options", "ScanHTMLLinks", scanLinks)
-            h.Mail("Inbox", "sender@mail.example", "Download", text:="Your invoice is at http://bad.example/files/invoice.exe")
+            h.Mail("Inbox", "sender@mail.example", "Download", text:=text)
             h.Start()
             h.SelectMails("Download")
             Assert.Equal(quarantined, h.Quarantined("Download"))
@@ -141,10 +142,7 @@ Public Class RuleTests
             h.Start()
             Dim whole = Latin1.GetString(JobTests.Zip("invoice.exe"))
             Dim centralDirectory = whole.Substring(whole.IndexOf("PK" & ChrW(1) & ChrW(2)))
-            Dim part = h.Addin.ReturnSearhcableZipPart(whole)
-            Assert.EndsWith(centralDirectory, part)
-            ' Mid counts from 1, so the last character of the file data before it may come along.
-            Assert.InRange(part.Length, centralDirectory.Length, centralDirectory.Length + 1)
+            Assert.Equal(centralDirectory, h.Addin.ReturnSearhcableZipPart(whole))
             Assert.Equal("", h.Addin.ReturnSearhcableZipPart(whole.Substring(0, whole.IndexOf("PK" & ChrW(5) & ChrW(6)))))
         End Using
     End Sub
@@ -185,7 +183,7 @@ Public Class RuleTests
         Using h As New Harness()
             File.WriteAllText(Harness.AddinFolder & "PhishSaverwhitelist.txt", "good.example" & vbCrLf)
             Dim eml = h.Mail(folder, "news@mail.example", "News",
-                             html:="<p><a href=""https://www.good.example/home"">Home</a> or <a href=""http://phish.example/login"">Log in</a></p>")
+                             html:="<p>Log in: <a href=""https://www.good.example/home"">Home</a> or <a href=""http://phish.example/login"">Log in</a></p>")
             h.Start()
             GlobalVariables.PhishSaver = True
             h.OpenFolder(folder)
@@ -195,6 +193,8 @@ Public Class RuleTests
             Dim html = MimeMessage.Load(eml).HtmlBody
             Assert.Contains("href=""https://www.good.example/home""", html)
             Assert.Equal(Not removed, html.Contains("http://phish.example/login"))
+            Assert.Equal(removed, html.Contains(">Link replaced by RansomSaver</a>"))
+            Assert.Contains("<p>Log in: <a", html)
             Dim recordFolder = Path.Combine(Harness.PhishSaverFolder, "RansomSaver4", "PhishSaver")
             Dim records = If(Directory.Exists(recordFolder), Directory.GetFiles(recordFolder).Select(Function(f) File.ReadAllText(f)).ToList(), New List(Of String))
             Assert.Equal(removed, records.Any(Function(record) record.Contains("http://phish.example/login")))
