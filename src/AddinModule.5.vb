@@ -146,7 +146,7 @@ Partial Public Class AddinModule
         ForwardEmailForInspection()
     End Sub
     Private Sub ForwardEmailForInspection()
-        GCalledFromActionsStr = "Re-Check Email"
+        GCalledFromActionsStr = "Forward for Inspection"
         Application.DoEvents()
         If GOptionDebugMode = True Then LogDebug("Run Forward for Inspection")
         Dim actxplr As Outlook.Explorer = Nothing
@@ -310,8 +310,9 @@ Partial Public Class AddinModule
                     For i As Integer = 1 To count
                         MI = TryCast(items(i), Outlook.MailItem)
                         If Not MI Is Nothing Then
-                            If MI.Recipients.Count <> 0 Then
-                                For Each recip In MI.Recipients
+                            Dim recipients As Outlook.Recipients = MI.Recipients
+                            If recipients.Count <> 0 Then
+                                For Each recip In recipients
                                     EmailAddress = recip.Address
                                     If IsValidEmailFormat(EmailAddress) Then
 
@@ -356,8 +357,13 @@ Partial Public Class AddinModule
 
 
                                     End If
+                                    ReleaseIfComObject(recip)
+                                    recip = Nothing
                                 Next
                             End If
+                            ReleaseIfComObject(recipients)
+                            ReleaseIfComObject(MI)
+                            MI = Nothing
                         End If
                     Next
                     MessageBox.Show(My.Resources.LNewWhL & SendWhiteListCount.ToString & Environment.NewLine & My.Resources.LNewDomWhL & DomWhiteListCount.ToString, "RansomSaver")
@@ -409,7 +415,8 @@ Partial Public Class AddinModule
         Dim outlookUserProp As Outlook.UserProperties = Nothing
         Dim umo As Outlook.UserProperty = Nothing
         Try
-            umo = email.UserProperties.Add("PhishSaver", Outlook.OlUserPropertyType.olText, False, 1)
+            outlookUserProp = email.UserProperties
+            umo = outlookUserProp.Add("PhishSaver", Outlook.OlUserPropertyType.olText, False, 1)
             umo.Value = "Scanned"
             email.Save()
         Catch ex As Exception
@@ -459,9 +466,8 @@ Partial Public Class AddinModule
             Dim items As Outlook.Items = Nothing
             Dim SendWhiteListCount As Integer = 0
             Dim DomWhiteListCount As Integer = 0
-            ' There is no Catch. An address without "@", or without a dot after it, makes IndexOf
-            ' or Substring throw. The exception leaves this function once the Finally has reset
-            ' the cursor and released the folder objects.
+            ' There is no Catch. An exception leaves this function once the Finally has reset the
+            ' cursor and released the folder objects.
             Try
                 Cursor.Current = Cursors.WaitCursor
                 outlookNs = OutlookApp.GetNamespace("MAPI")
@@ -476,9 +482,9 @@ Partial Public Class AddinModule
                             For Each recip In MI.Recipients
                                 Dim EmailAddress As String = recip.Address
                                 Dim index As Integer = EmailAddress.IndexOf("@")
-                                Dim dotindex As Integer = EmailAddress.IndexOf(".", index)
-                                Dim strDomain As String = EmailAddress.Substring(index + 1, dotindex - 1 - index)
-                                If Dict_PhishSaverEmailDomains.ContainsKey(strDomain.ToLower) Then
+                                Dim strDomain As String = EmailAddress.Substring(index + 1)
+                                ' Like the Sent Items whitelist, only valid addresses give a domain.
+                                If Not IsValidEmailFormat(EmailAddress) OrElse Dict_PhishSaverEmailDomains.ContainsKey(strDomain.ToLower) Then
                                 Else
                                     Dict_PhishSaverEmailDomains.Add(strDomain.ToLower, True)
                                     Dim listPath21 As String

@@ -31,7 +31,7 @@ Partial Public Class AddinModule
             For i = 1 To selectedItems.Count Step 1
                 If TypeOf selectedItems.Item(i) Is Outlook.MailItem Then
                     objMailItem = selectedItems.Item(i)
-                    If Not objMailItem.SenderEmailAddress.ToString Is "" Then
+                    If objMailItem.SenderEmailAddress <> "" Then
                         omailItemAddress = objMailItem.SenderEmailAddress.ToString
                         If (Dict_emails.ContainsKey(omailItemAddress.ToLower)) Then
                             MessageBox.Show(omailItemAddress.ToLower & My.Resources.Resources.LAlreadyScanned, "RansomSaver")
@@ -47,6 +47,11 @@ Partial Public Class AddinModule
                     End If
                 End If
             Next
+
+        Catch ex As Exception
+            MsgBox("AM_AddToWhiteList - " & My.Resources.Resources.LAddToWhiteL & ex.Message, MsgBoxStyle.Critical, "RansomSaver")
+
+        Finally
             ' objMailItem refers only to the last mail item seen. Releasing it and the objects
             ' below drops the add-in's references so Outlook can free them.
             If objMailItem IsNot Nothing Then
@@ -58,10 +63,6 @@ Partial Public Class AddinModule
             If objExp IsNot Nothing Then
                 ReleaseIfComObject(objExp)
             End If
-
-        Catch ex As Exception
-            MsgBox("AM_AddToWhiteList - " & My.Resources.Resources.LAddToWhiteL & ex.Message, MsgBoxStyle.Critical, "RansomSaver")
-
         End Try
 
     End Sub
@@ -82,22 +83,21 @@ Partial Public Class AddinModule
             For i = 1 To selectedItems.Count Step 1
                 If TypeOf selectedItems.Item(i) Is Outlook.MailItem Then
                     objMailItem = selectedItems.Item(i)
-                    If Not objMailItem.SenderEmailAddress.ToString Is "" Then
+                    If objMailItem.SenderEmailAddress <> "" Then
                         omailItemAddress = objMailItem.SenderEmailAddress.ToString
-                        If omailItemAddress Is Nothing Then
+                        If omailItemAddress.IndexOf("@") < 0 Then
                             MessageBox.Show(My.Resources.Resources.LNoSenderEmail)
                         Else
                             Dim fd As Integer = omailItemAddress.IndexOf("@")
                             Dim sd As Integer = omailItemAddress.IndexOf(".", fd)
+                            If sd < 0 Then sd = omailItemAddress.Length
                             Dim mydomain As String = omailItemAddress.Substring(fd + 1, sd - 1 - fd)
                             Dim senderdomain As String = omailItemAddress.Substring(fd + 1)
 
                             '------------------ PhishSaver exclusions List -------------------------
                             If (PhishSaverExcludedDomains.ContainsKey(mydomain.ToLower) OrElse PhishSaverExcludedDomains.ContainsKey(mydomain.ToLower & ".")) Then
                                 MessageBox.Show(My.Resources.Resources.LCanNotPhWhitel, "RansomSaver")
-                                ' Exit Sub stops processing the remaining selected items and skips
-                                ' the COM releases below.
-                                Exit Sub
+                                Continue For
                             End If
 
 
@@ -120,6 +120,11 @@ Partial Public Class AddinModule
                     End If
                 End If
             Next
+
+        Catch ex As Exception
+            MsgBox("AM_AddToPhishSaverWhiteList - " & My.Resources.Resources.LAddToWhiteL & ex.Message, MsgBoxStyle.Critical, "RansomSaver")
+
+        Finally
             If objMailItem IsNot Nothing Then
                 ReleaseIfComObject(objMailItem)
             End If
@@ -129,10 +134,6 @@ Partial Public Class AddinModule
             If objExp IsNot Nothing Then
                 ReleaseIfComObject(objExp)
             End If
-
-        Catch ex As Exception
-            MsgBox("AM_AddToPhishSaverWhiteList - " & My.Resources.Resources.LAddToWhiteL & ex.Message, MsgBoxStyle.Critical, "RansomSaver")
-
         End Try
 
     End Sub
@@ -322,7 +323,7 @@ Partial Public Class AddinModule
 
                         Case 0
                             '-------------------------------Convert WithLinks to withNoLinks -------------
-                            Dim bindex As Integer = MyBodyFormated.LastIndexOf("<!--withLinks ") + 13
+                            Dim bindex As Integer = MyBodyFormated.LastIndexOf("<!--withLinks ") + 14
                             Dim eIndex As Integer = MyBodyFormated.IndexOf(" EndOfWithLinks -->")
                             Dim MyInitialMessage As String = MyBodyFormated.Substring(bindex, eIndex - bindex)
                             Dim MyNewSTringTemp As String = MyBodyFormated.Substring(0, eIndex + 19)
@@ -340,10 +341,10 @@ Partial Public Class AddinModule
                             Dim ReplacedMessage As String = "<!-- withNoLinks " & NewStrToInsert & " EndOfWithNoLinks -->"
 
                             ' Everything up to and including the closing marker is replaced by the
-                            ' restored original. The text that followed is then wrapped as the new
-                            ' withNoLinks block.
+                            ' restored original. The text that followed it is then put back wrapped
+                            ' as the new withNoLinks block.
                             MyBodyFormated = MyBodyFormated.Replace(MyNewSTringTemp, MyInitialMessage)
-                            MyBodyFormated = MyBodyFormated.Replace(NewStrToInsert, ReplacedMessage)
+                            MyBodyFormated = MyBodyFormated.Remove(MyInitialMessage.Length) & ReplacedMessage
                             ' The edited inner HTML goes back into the full HTMLBody by plain text
                             ' replacement, so MyBodyOrig must still occur there unchanged. Save is
                             ' what makes the change persist.
@@ -366,8 +367,10 @@ Partial Public Class AddinModule
                             Dim ReplacementMessage As String = "<!--withLinks " & OldIsolatedMessage & " EndOfWithLinks -->"
 
 
+                            ' The text before the marker, at the start of the body, is put back
+                            ' wrapped as the new withLinks block.
                             MyBodyFormated = MyBodyFormated.Replace(MyTextToReplace, MyActualMessage)
-                            MyBodyFormated = MyBodyFormated.Replace(OldIsolatedMessage, ReplacementMessage)
+                            MyBodyFormated = ReplacementMessage & MyBodyFormated.Substring(eIndex)
 
                             SelectedMail.HTMLBody = SelectedMail.HTMLBody.Replace(MyBodyOrig, MyBodyFormated)
                             SelectedMail.Save()
