@@ -88,7 +88,7 @@ Partial Public Class AddinModule
         Try
             GlobalVariables.Session = CreateObject("Redemption.RDOSession")
             GlobalVariables.Session.Logon()
-            GlobalVariables.Session.MAPIOBJECT = GlobalVariables.Session.MAPIOBJECT
+            GlobalVariables.Session.MAPIOBJECT = OutlookApp.Session.MAPIOBJECT
             Dim olDefaultDeletedItems As Redemption.RDOFolder = GlobalVariables.Session.GetDefaultFolder(rdoDefaultFolders.olFolderDeletedItems)
             GlobalVariables.GDefaultDeletedItemsName = olDefaultDeletedItems.Name
             Dim folderEntryId As Object = Nothing

@@ -134,7 +134,7 @@ Module Module1
         GlobalVariables.GExtensionFoundInMyInStr = ""
         For Each sub_array In array
             found_it = myString.IndexOf(sub_array, StringComparison.OrdinalIgnoreCase) 'Perform a CaseInsensitive Search
-            If found_it > 0 Then
+            If found_it >= 0 Then
                 GlobalVariables.GExtensionFoundInMyInStr = sub_array
                 Return True
             Else
@@ -147,15 +147,15 @@ Module Module1
     Friend Function RetCleanmyStringforRAR(ByVal mystring As String) As String
         Dim newString As String = ""
 
-        For x As Long = 1 To Len(mystring) - 1
+        For x As Long = 0 To Len(mystring) - 1
 
             If (AscW(mystring.Chars(x)) >= 32) Or AscW(mystring.Chars(x)) = 24 Then
-                newString += CStr(AscW(mystring.Chars(x)))
+                newString += mystring.Chars(x)
             End If
         Next
 
 
-        Return mystring
+        Return newString
     End Function
 
     ''' <summary>
@@ -209,7 +209,13 @@ Module Module1
             memoryStream.Position = 0
 
             Using gZipStream As New IO.Compression.GZipStream(memoryStream, IO.Compression.CompressionMode.Decompress)
-                gZipStream.Read(buffer, 0, buffer.Length)
+                ' Read returns what it has so far, so it is called until the buffer is full.
+                Dim bytesRead As Integer = 0
+                Do While bytesRead < buffer.Length
+                    Dim count As Integer = gZipStream.Read(buffer, bytesRead, buffer.Length - bytesRead)
+                    If count = 0 Then Exit Do
+                    bytesRead += count
+                Loop
             End Using
 
             Return Text.Encoding.Unicode.GetString(buffer, 0, buffer.Length)

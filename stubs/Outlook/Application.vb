@@ -76,6 +76,13 @@ Public Class [NameSpace]
         Return New Folder(Path.Combine(storePath, name))
     End Function
 
+    ' What Redemption takes to share this session: the session itself.
+    Public ReadOnly Property MAPIOBJECT As Object
+        Get
+            Return Me
+        End Get
+    End Property
+
     ' The store's top-level folders.
     Public ReadOnly Property Folders As Folders
         Get
