@@ -344,7 +344,7 @@ Partial Public Class AddinModule
                             ' restored original. The text that followed it is then put back wrapped
                             ' as the new withNoLinks block.
                             MyBodyFormated = MyBodyFormated.Replace(MyNewSTringTemp, MyInitialMessage)
-                            MyBodyFormated = MyBodyFormated.Remove(MyInitialMessage.Length) & ReplacedMessage
+                            MyBodyFormated = MyBodyFormated.Substring(0, MyInitialMessage.Length) & ReplacedMessage
                             ' The edited inner HTML goes back into the full HTMLBody by plain text
                             ' replacement, so MyBodyOrig must still occur there unchanged. Save is
                             ' what makes the change persist.
