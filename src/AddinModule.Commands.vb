@@ -231,7 +231,7 @@ Partial Public Class AddinModule
         End Try
     End Sub
 
-    Private Sub AdxRibbonButtonShowHowtiWorks_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles AdxRibbonButtonShowHowtiWorks.OnClick
+    Private Sub AdxRibbonButtonShowHowItWorks_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles AdxRibbonButtonShowHowItWorks.OnClick
         ShowHowItWorks()
     End Sub
     Private Sub ShowHowItWorks()

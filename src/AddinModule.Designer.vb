@@ -30,7 +30,7 @@ Partial Class AddinModule
     Me.AdxRibbonButtonWhiteList = New AddinExpress.MSO.ADXRibbonButton(Me.components)
     Me.AdxRibbonButton5 = New AddinExpress.MSO.ADXRibbonButton(Me.components)
     Me.Rbnt_WhitelistSendFolder = New AddinExpress.MSO.ADXRibbonButton(Me.components)
-    Me.AdxRibbonButtonShowHowtiWorks = New AddinExpress.MSO.ADXRibbonButton(Me.components)
+    Me.AdxRibbonButtonShowHowItWorks = New AddinExpress.MSO.ADXRibbonButton(Me.components)
     Me.AdxRibbonButton4 = New AddinExpress.MSO.ADXRibbonButton(Me.components)
     Me.AdxRibbonButton3 = New AddinExpress.MSO.ADXRibbonButton(Me.components)
     Me.AdxRibbonSeparator1 = New AddinExpress.MSO.ADXRibbonSeparator(Me.components)
@@ -236,7 +236,7 @@ Partial Class AddinModule
     Me.AdxRibbonGroup1.Controls.Add(Me.AdxRibbonButtonWhiteList)
     Me.AdxRibbonGroup1.Controls.Add(Me.AdxRibbonButton5)
     Me.AdxRibbonGroup1.Controls.Add(Me.Rbnt_WhitelistSendFolder)
-    Me.AdxRibbonGroup1.Controls.Add(Me.AdxRibbonButtonShowHowtiWorks)
+    Me.AdxRibbonGroup1.Controls.Add(Me.AdxRibbonButtonShowHowItWorks)
     Me.AdxRibbonGroup1.Controls.Add(Me.AdxRibbonButton4)
     Me.AdxRibbonGroup1.Controls.Add(Me.AdxRibbonButton3)
     Me.AdxRibbonGroup1.Controls.Add(Me.AdxRibbonSeparator1)
@@ -321,16 +321,16 @@ Partial Class AddinModule
     Me.Rbnt_WhitelistSendFolder.Ribbons = CType(16777216, AddinExpress.MSO.ADXRibbons)
     Me.Rbnt_WhitelistSendFolder.Size = AddinExpress.MSO.ADXRibbonXControlSize.Large
     '
-    'AdxRibbonButtonShowHowtiWorks
+    'AdxRibbonButtonShowHowItWorks
     '
-    Me.AdxRibbonButtonShowHowtiWorks.Caption = "Show me How it Works"
-    Me.AdxRibbonButtonShowHowtiWorks.Id = "adxRibbonButton_e9a6a2ee66a14c74973d768031642397"
-    Me.AdxRibbonButtonShowHowtiWorks.Image = 11
-    Me.AdxRibbonButtonShowHowtiWorks.ImageList = Me.ImageList1
-    Me.AdxRibbonButtonShowHowtiWorks.ImageTransparentColor = System.Drawing.Color.Transparent
-    Me.AdxRibbonButtonShowHowtiWorks.Ribbons = CType(16777216, AddinExpress.MSO.ADXRibbons)
-    Me.AdxRibbonButtonShowHowtiWorks.ScreenTip = "Open our QuickStart web page"
-    Me.AdxRibbonButtonShowHowtiWorks.Size = AddinExpress.MSO.ADXRibbonXControlSize.Large
+    Me.AdxRibbonButtonShowHowItWorks.Caption = "Show me How it Works"
+    Me.AdxRibbonButtonShowHowItWorks.Id = "adxRibbonButton_e9a6a2ee66a14c74973d768031642397"
+    Me.AdxRibbonButtonShowHowItWorks.Image = 11
+    Me.AdxRibbonButtonShowHowItWorks.ImageList = Me.ImageList1
+    Me.AdxRibbonButtonShowHowItWorks.ImageTransparentColor = System.Drawing.Color.Transparent
+    Me.AdxRibbonButtonShowHowItWorks.Ribbons = CType(16777216, AddinExpress.MSO.ADXRibbons)
+    Me.AdxRibbonButtonShowHowItWorks.ScreenTip = "Open our QuickStart web page"
+    Me.AdxRibbonButtonShowHowItWorks.Size = AddinExpress.MSO.ADXRibbonXControlSize.Large
     '
     'AdxRibbonButton4
     '

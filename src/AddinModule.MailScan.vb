@@ -279,7 +279,7 @@ GetOut:
                     If GlobalVariables.attach.Type = Redemption.rdoAttachmentType.olByValue Then
                         If InStrRev(GlobalVariables.attach.FileName.ToLower(), ".zip") <> 0 Then
                             Stuff = GlobalVariables.attach.AsText
-                            Stuff = ReturnSearhcableZipPart(Stuff)
+                            Stuff = ReturnSearchableZipPart(Stuff)
                             If Len(Stuff) = 0 Then Stuff = GlobalVariables.attach.AsText
                             If MyInStr(CStr(Stuff), GlobalVariables.BlockedExtensionsInArchives) = True Then
                                 If GNestedZipRarAsRansomWare = False And (GExtensionFoundInMyInStr = ".rar" Or GExtensionFoundInMyInStr = ".zip" Or GExtensionFoundInMyInStr = ".7z") Then

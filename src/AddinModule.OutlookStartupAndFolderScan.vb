@@ -266,7 +266,7 @@ Partial Public Class AddinModule
                 System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("es")
             End If
             ' Runs even when no branch matched, so texts are reapplied in the current culture.
-            ChangeLanguege()
+            ChangeLanguage()
         Catch
         End Try
     End Sub
@@ -278,7 +278,7 @@ Partial Public Class AddinModule
     ''' signature and returns the text from that offset on. Returns an empty string when no record
     ''' is found or any step throws.
     ''' </summary>
-    Function ReturnSearhcableZipPart(ByVal mystring As String) As String
+    Function ReturnSearchableZipPart(ByVal mystring As String) As String
         Dim myNEWstring As String
         Dim mystringstart As Long = mystring.Length
         Dim HexCentralDiskFileSize As String

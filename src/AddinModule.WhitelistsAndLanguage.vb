@@ -238,7 +238,7 @@ Partial Public Class AddinModule
             Thread.CurrentThread.CurrentCulture = New CultureInfo("es")
             Thread.CurrentThread.CurrentUICulture = New CultureInfo("es")
         End If
-        ChangeLanguege()
+        ChangeLanguage()
 
     End Sub
 
@@ -246,7 +246,7 @@ Partial Public Class AddinModule
     ''' Each command bar button reuses the resource string of its ribbon counterpart. A new or
     ''' renamed button needs its caption set in both lists.
     ''' </summary>
-    Public Sub ChangeLanguege()
+    Public Sub ChangeLanguage()
 
         AdxRibbonButton1.Caption = My.Resources.Resources.LAdxRibbonButton1
         AdxRibbonButton2.Caption = My.Resources.Resources.LAdxRibbonButton2
@@ -255,7 +255,7 @@ Partial Public Class AddinModule
         AdxRibbonButtonWhiteList.Caption = My.Resources.Resources.LAdxRibbonButtonWhiteList
         AdxRibbonButton5.Caption = My.Resources.Resources.LAdxRibbonButton5
         Rbnt_WhitelistSendFolder.Caption = My.Resources.Resources.LRbnt_WhitelistSendFolder
-        AdxRibbonButtonShowHowtiWorks.Caption = My.Resources.Resources.LAdxRibbonButtonShowHowtiWorks
+        AdxRibbonButtonShowHowItWorks.Caption = My.Resources.Resources.LAdxRibbonButtonShowHowItWorks
         AdxRibbonButton4.Caption = My.Resources.Resources.LAdxRibbonButton4
         AdxRibbonButton3.Caption = My.Resources.Resources.LAdxRibbonButton3
 
@@ -266,7 +266,7 @@ Partial Public Class AddinModule
         adxPhishWhitelist.Caption = My.Resources.Resources.LAdxRibbonButton5
         AdxWhitelistSendFolder.Caption = My.Resources.Resources.LRbnt_WhitelistSendFolder
         AdxCommandBarButton8.Caption = My.Resources.Resources.LAdxRibbonReCheckSingleItem
-        AdxCommandBarButton6.Caption = My.Resources.Resources.LAdxRibbonButtonShowHowtiWorks
+        AdxCommandBarButton6.Caption = My.Resources.Resources.LAdxRibbonButtonShowHowItWorks
         AdxCommandBarButton7.Caption = My.Resources.Resources.LAdxRibbonButton4
         AdxCommandBarButton3.Caption = My.Resources.Resources.LAdxRibbonButton3
     End Sub

@@ -87,7 +87,7 @@ Partial Public Class AddinModule
     Friend WithEvents AdxRibbonReCheckSingleItem As ADXRibbonButton
     Friend WithEvents AdxRibbonForwardEmailForInspection As AddinExpress.MSO.ADXRibbonButton
     Friend WithEvents AdxRibbonButton4 As AddinExpress.MSO.ADXRibbonButton
-    Friend WithEvents AdxRibbonButtonShowHowtiWorks As AddinExpress.MSO.ADXRibbonButton
+    Friend WithEvents AdxRibbonButtonShowHowItWorks As AddinExpress.MSO.ADXRibbonButton
     Friend WithEvents AdxRibbonButtonWhiteList As AddinExpress.MSO.ADXRibbonButton
     Friend WithEvents AdxCommandBarButton4 As AddinExpress.MSO.ADXCommandBarButton
     Friend WithEvents AdxCommandBarButton5 As AddinExpress.MSO.ADXCommandBarButton

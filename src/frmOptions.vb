@@ -205,9 +205,9 @@ Public Class frmOptions
 
         Try
             ' Option Compare Text makes these name matches case-insensitive. An unlisted name
-            ' leaves the thread culture as it was, and ChangeLanguege then uses that culture.
+            ' leaves the thread culture as it was, and ChangeLanguage then uses that culture.
             If GlobalVariables.selectedLang = "English" Then
-                ' The culture must be set before ChangeLanguege, because the My.Resources lookups
+                ' The culture must be set before ChangeLanguage, because the My.Resources lookups
                 ' follow the current UI culture.
                 Thread.CurrentThread.CurrentCulture = New CultureInfo("en")
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("en")
@@ -231,7 +231,7 @@ Public Class frmOptions
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("es")
             End If
             ' Change lang if needed
-            ChangeLanguege()
+            ChangeLanguage()
         Catch ex As Exception
         End Try
     End Sub
@@ -291,13 +291,13 @@ Public Class frmOptions
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("es")
             End If
             ' Change lang if needed
-            ChangeLanguege()
+            ChangeLanguage()
         Catch ex As Exception
         End Try
 
     End Sub
 
-    Private Sub ChangeLanguege()
+    Private Sub ChangeLanguage()
         ' The title is set through the shared ofrmOptions instance, not Me.
         ofrmOptions.Text = My.Resources.Resources.frmOptions
         MetroLabel3.Text = My.Resources.Resources.MetroLabel3Options

@@ -35,7 +35,7 @@ Public Class frmProgress
         End If
         ' This must run after the culture is set, because the resource strings are looked up under
         ' the current UI culture.
-        ChangeLanguege()
+        ChangeLanguage()
     End Sub
 
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
@@ -71,7 +71,7 @@ Public Class frmProgress
         End If
     End Sub
 
-    Private Sub ChangeLanguege()
+    Private Sub ChangeLanguage()
         Try
             ' If a resource lookup throws, the remaining labels keep their earlier text.
             ofrmProgress.Text = My.Resources.Resources.frmProgressProgress

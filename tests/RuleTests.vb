@@ -137,13 +137,13 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub ReturnSearhcableZipPartGivesTheCentralDirectoryAndNothingWithoutItsEndRecord()
+    Public Sub ReturnSearchableZipPartGivesTheCentralDirectoryAndNothingWithoutItsEndRecord()
         Using h As New Harness()
             h.Start()
             Dim whole = Latin1.GetString(JobTests.Zip("invoice.exe"))
             Dim centralDirectory = whole.Substring(whole.IndexOf("PK" & ChrW(1) & ChrW(2)))
-            Assert.Equal(centralDirectory, h.Addin.ReturnSearhcableZipPart(whole))
-            Assert.Equal("", h.Addin.ReturnSearhcableZipPart(whole.Substring(0, whole.IndexOf("PK" & ChrW(5) & ChrW(6)))))
+            Assert.Equal(centralDirectory, h.Addin.ReturnSearchableZipPart(whole))
+            Assert.Equal("", h.Addin.ReturnSearchableZipPart(whole.Substring(0, whole.IndexOf("PK" & ChrW(5) & ChrW(6)))))
         End Using
     End Sub
 

@@ -188,9 +188,9 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized string similar to Show me How it Works.
         '''</summary>
-        Friend ReadOnly Property LAdxRibbonButtonShowHowtiWorks() As String
+        Friend ReadOnly Property LAdxRibbonButtonShowHowItWorks() As String
             Get
-                Return ResourceManager.GetString("LAdxRibbonButtonShowHowtiWorks", resourceCulture)
+                Return ResourceManager.GetString("LAdxRibbonButtonShowHowItWorks", resourceCulture)
             End Get
         End Property
         
