@@ -345,12 +345,12 @@ Partial Public Class AddinModule
                                             If Dict_PhishSaverEmailDomains.ContainsKey(strEmailDomain.ToLower) Then
                                             Else
                                                 Dict_PhishSaverEmailDomains.Add(strEmailDomain.ToLower, True)
-                                                Dim listPath21 As String
-                                                listPath21 = GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt"
-                                                Dim list21 As New List(Of String)
-                                                list21.AddRange(System.IO.File.ReadAllLines(listPath21))
-                                                list21.Add(strEmailDomain.ToLower)
-                                                System.IO.File.WriteAllLines(listPath21, list21.ToArray())
+                                                Dim domainListPath As String
+                                                domainListPath = GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt"
+                                                Dim domainList As New List(Of String)
+                                                domainList.AddRange(System.IO.File.ReadAllLines(domainListPath))
+                                                domainList.Add(strEmailDomain.ToLower)
+                                                System.IO.File.WriteAllLines(domainListPath, domainList.ToArray())
                                                 DomWhiteListCount += 1
                                             End If
                                         End If
@@ -412,18 +412,18 @@ Partial Public Class AddinModule
     ''' swallowed, leaving the item unmarked without notice.
     ''' </summary>
     Public Sub MarkEmailAsScanned_PhishSaver(ByVal email As Outlook.MailItem)
-        Dim outlookUserProp As Outlook.UserProperties = Nothing
-        Dim umo As Outlook.UserProperty = Nothing
+        Dim userProperties As Outlook.UserProperties = Nothing
+        Dim userProperty As Outlook.UserProperty = Nothing
         Try
-            outlookUserProp = email.UserProperties
-            umo = outlookUserProp.Add("PhishSaver", Outlook.OlUserPropertyType.olText, False, 1)
-            umo.Value = "Scanned"
+            userProperties = email.UserProperties
+            userProperty = userProperties.Add("PhishSaver", Outlook.OlUserPropertyType.olText, False, 1)
+            userProperty.Value = "Scanned"
             email.Save()
         Catch ex As Exception
 
         Finally
-            If Not IsNothing(umo) Then ReleaseIfComObject(umo)
-            If Not IsNothing(outlookUserProp) Then ReleaseIfComObject(outlookUserProp)
+            If Not IsNothing(userProperty) Then ReleaseIfComObject(userProperty)
+            If Not IsNothing(userProperties) Then ReleaseIfComObject(userProperties)
         End Try
     End Sub
     ''' <summary>
@@ -487,12 +487,12 @@ Partial Public Class AddinModule
                                 If Not IsValidEmailFormat(EmailAddress) OrElse Dict_PhishSaverEmailDomains.ContainsKey(strDomain.ToLower) Then
                                 Else
                                     Dict_PhishSaverEmailDomains.Add(strDomain.ToLower, True)
-                                    Dim listPath21 As String
-                                    listPath21 = GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt"
-                                    Dim list21 As New List(Of String)
-                                    list21.AddRange(System.IO.File.ReadAllLines(listPath21))
-                                    list21.Add(strDomain.ToLower)
-                                    System.IO.File.WriteAllLines(listPath21, list21.ToArray())
+                                    Dim domainListPath As String
+                                    domainListPath = GlobalVariables.ProjectPath & "/PhishSaverwhitelist.txt"
+                                    Dim domainList As New List(Of String)
+                                    domainList.AddRange(System.IO.File.ReadAllLines(domainListPath))
+                                    domainList.Add(strDomain.ToLower)
+                                    System.IO.File.WriteAllLines(domainListPath, domainList.ToArray())
                                     DomWhiteListCount += 1
                                 End If
                                 ' Each recipient and mail item is released inside the loop rather

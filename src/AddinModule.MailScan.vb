@@ -113,7 +113,7 @@ Partial Public Class AddinModule
 
                         Dim doc As New HtmlDocument()
                         Dim dict_Phish As New Dictionary(Of String, Integer)
-                        Dim PhishSaverEmailAccountRootFolderName As String = ""
+                        Dim PhishSaverEmailMessageID As String = ""
                         Dim PhishSaverEmailReceivedDate As DateTime = Nothing
 
                         'Check to see if email was already scanned, any one action will mark email as scanned
@@ -183,15 +183,15 @@ Partial Public Class AddinModule
                         oitem.Save()
 
                         Dim myProp As Outlook.PropertyAccessor = oitem.PropertyAccessor
-                        PhishSaverEmailAccountRootFolderName = myProp.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x1035001E").ToString
+                        PhishSaverEmailMessageID = myProp.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x1035001E").ToString
                         PhishSaverEmailReceivedDate = oitem.ReceivedTime
                         If myProp IsNot Nothing Then ReleaseIfComObject(myProp)
                         ' Save the Dictionary to a text file
                         Dim LocalAppFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
                         Dim PhishSaverAppDataFolder As String = System.IO.Path.Combine(LocalAppFolder, "Contoso Ltd/RansomSaver4/PhishSaver/")
                         Dim PhishSaverDateFormat As String = "yyyy-MMM-d HH.mm"
-                        Dim PhishSaverCleanEmailRootFolderName As String = RemoveInvalidFileNameChars(PhishSaverEmailAccountRootFolderName)
-                        Dim PhishSaverFileName As String = PhishSaverAppDataFolder & PhishSaverCleanEmailRootFolderName & " " & PhishSaverEmailReceivedDate.ToString(PhishSaverDateFormat) & ".txt"
+                        Dim PhishSaverCleanMessageID As String = RemoveInvalidFileNameChars(PhishSaverEmailMessageID)
+                        Dim PhishSaverFileName As String = PhishSaverAppDataFolder & PhishSaverCleanMessageID & " " & PhishSaverEmailReceivedDate.ToString(PhishSaverDateFormat) & ".txt"
                         If Directory.Exists(PhishSaverAppDataFolder) = True Then
                         Else
                             Directory.CreateDirectory(PhishSaverAppDataFolder)

@@ -281,8 +281,8 @@ Partial Public Class AddinModule
     Function ReturnSearchableZipPart(ByVal mystring As String) As String
         Dim myNEWstring As String
         Dim mystringstart As Long = mystring.Length
-        Dim HexCentralDiskFileSize As String
-        Dim DecentralDiskFileSize As Long
+        Dim HexCentralDirectoryOffset As String
+        Dim CentralDirectoryOffset As Long
         Dim x As Long
 
         x = mystringstart
@@ -300,17 +300,17 @@ Partial Public Class AddinModule
                         ' For example, characters 34 12 00 00 give "00001234", which is 4660. Each
                         ' character must hold a single byte so that each piece stays two hex
                         ' digits.
-                        HexCentralDiskFileSize = Hex(AscW(mystring.Chars(x + 3))).PadLeft(2, "0"c)
-                        HexCentralDiskFileSize += Hex(AscW(mystring.Chars(x + 2))).PadLeft(2, "0"c)
-                        HexCentralDiskFileSize += Hex(AscW(mystring.Chars(x + 1))).PadLeft(2, "0"c)
-                        HexCentralDiskFileSize += Hex(AscW(mystring.Chars(x))).PadLeft(2, "0"c)
+                        HexCentralDirectoryOffset = Hex(AscW(mystring.Chars(x + 3))).PadLeft(2, "0"c)
+                        HexCentralDirectoryOffset += Hex(AscW(mystring.Chars(x + 2))).PadLeft(2, "0"c)
+                        HexCentralDirectoryOffset += Hex(AscW(mystring.Chars(x + 1))).PadLeft(2, "0"c)
+                        HexCentralDirectoryOffset += Hex(AscW(mystring.Chars(x))).PadLeft(2, "0"c)
                         ' Convert.ToInt32 returns values above 7FFFFFFF as negative numbers.
-                        DecentralDiskFileSize = Convert.ToInt32(HexCentralDiskFileSize, 16)
+                        CentralDirectoryOffset = Convert.ToInt32(HexCentralDirectoryOffset, 16)
                         Try
                             ' The offset counts from 0 and Mid from 1. A start of zero or below
                             ' throws and gives an empty result, and a start past the end returns
                             ' an empty string.
-                            Dim myz As String = Mid(mystring, CInt(DecentralDiskFileSize) + 1)
+                            Dim myz As String = Mid(mystring, CInt(CentralDirectoryOffset) + 1)
                             myNEWstring = myz
                         Catch exx As Exception
                             myNEWstring = ""
@@ -377,7 +377,7 @@ theend:
             If Not myolExp Is Nothing Then
                 Try
 
-                    ' This guard also ensures counterxxxx gets a nonzero value before Mod uses it.
+                    ' This guard also ensures collectInterval gets a nonzero value before Mod uses it.
                     If myolExp.CurrentFolder.Items.Count > 0 Then
 
                         GlobalVariables.GFolderNameForLog = myolExp.CurrentFolder.Name
@@ -386,17 +386,17 @@ theend:
 
                         Dim NumEmailsInFolder As Long = myolExp.CurrentFolder.Items.Count
                         Dim myx As Long = NumEmailsInFolder
-                        Dim counterxxxx As Integer
+                        Dim collectInterval As Integer
                         Dim myMail As Microsoft.Office.Interop.Outlook.MailItem
                         ' Memory is reclaimed every 3rd item for folders of up to 5000 items,
                         ' every 5th up to 20000, and every 8th above that. For example, a
                         ' 12000-item folder collects on every 5th index.
                         If NumEmailsInFolder >= 1 And NumEmailsInFolder <= 5000 Then
-                            counterxxxx = 3
+                            collectInterval = 3
                         ElseIf NumEmailsInFolder >= 5001 And NumEmailsInFolder <= 20000 Then
-                            counterxxxx = 5
+                            collectInterval = 5
                         ElseIf NumEmailsInFolder >= 20001 Then
-                            counterxxxx = 8
+                            collectInterval = 8
                         End If
 
                         ' Outlook collections are indexed from 1, so myx runs from Count down to
@@ -440,7 +440,7 @@ theend:
                                 End If
                             End If
 
-                            If myx Mod counterxxxx = 0 Then
+                            If myx Mod collectInterval = 0 Then
                                 GC.Collect()
 
                                 Application.DoEvents()

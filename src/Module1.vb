@@ -37,11 +37,11 @@ Module Module1
     ''' <summary>
     ''' One debug file with no daily rollover; each call adds a single timestamped line.
     ''' </summary>
-    Friend Sub LogDebug(ByVal pMessage2 As String)
+    Friend Sub LogDebug(ByVal pMessage As String)
         Using w As StreamWriter = File.AppendText(GlobalVariables.ProjectPath + "Debug.txt")
             ' Write the string to the file.
             w.Write(DateTime.Now.ToLongTimeString() + " " + DateTime.Now.ToLongDateString() + " ")
-            w.WriteLine(pMessage2)
+            w.WriteLine(pMessage)
         End Using
 
     End Sub
