@@ -19,7 +19,7 @@ Partial Public Class AddinModule
     ''' contributes only its even indices, and an odd-length one contributes every byte. Bytes below
     ''' 32 are dropped, so control characters never reach the name.
     ''' </summary>
-    Private Function Ret7ZFileName(ByVal parArray As Byte()) As String
+    Private Function Ret7ZFileName(ByVal bytes As Byte()) As String
         ' This function returns the entire file name of an attachment using the 7Z archive data.
 
         Dim strFileName As String = ""
@@ -27,9 +27,8 @@ Partial Public Class AddinModule
         ' string. An array shorter than 320 bytes raises one, because the start index goes
         ' negative.
         Try
-            Dim bytes As Byte() = parArray
-            Dim fnLen As Object = 320
-            Dim AcceptedVal As Object
+            Dim fnLen As Integer = 320
+            Dim AcceptedVal As Integer
             If bytes.Length Mod 2 = 0 Then
                 AcceptedVal = 1
             Else
@@ -37,7 +36,7 @@ Partial Public Class AddinModule
             End If
 
             ' Worked example: for a 1000-byte array the scan starts at index 680.
-            For i As Object = bytes.Length - fnLen To bytes.Length
+            For i As Integer = bytes.Length - fnLen To bytes.Length
                 If AcceptedVal = 1 Then
                     If i Mod 2 = 0 Then
                         If bytes(i) >= 32 Then strFileName &= Chr(bytes(i))
@@ -56,14 +55,13 @@ Partial Public Class AddinModule
     ''' Reads up to 320 name characters starting at index 1. Byte 0 is never read and bytes below 32
     ''' are skipped.
     ''' </summary>
-    Private Function RetRarFileName(ByVal parArray As Byte()) As String
+    Private Function RetRarFileName(ByVal bytes As Byte()) As String
         ' This function returns the entire file name of an attachment using RAR file header.
 
         Dim strFileName As String = ""
         ' An array shorter than 321 bytes raises inside the loop. The exception is swallowed and
         ' the partial name is returned.
         Try
-            Dim bytes As Byte() = parArray
             For i As Integer = 1 To 320
                 If bytes(i) >= 32 Then strFileName += Chr(bytes(i))
             Next
@@ -391,8 +389,6 @@ Partial Public Class AddinModule
     End Sub
 
     Private Sub AdxOutlookAppEvents_ItemLoad(sender As Object, item As Object) Handles AdxOutlookAppEvents.ItemLoad
-        Dim id As String = ""
-
     End Sub
     ''' <summary>
     ''' Removes every character listed by Path.GetInvalidFileNameChars, e.g. "a:b?.txt" becomes

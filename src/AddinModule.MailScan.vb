@@ -81,7 +81,7 @@ Partial Public Class AddinModule
         Catch
         End Try
         If oItemsInSelectedFolder Is Nothing Then Exit Sub
-        Dim count As Integer = CInt(oItemsInSelectedFolder.Count)
+        Dim count As Integer = oItemsInSelectedFolder.Count
         If count = 0 Then Exit Sub
         Dim oitem As Outlook.MailItem
         Dim oitem2 As Outlook.MailItem
@@ -117,9 +117,7 @@ Partial Public Class AddinModule
                         Dim PhishSaverEmailReceivedDate As DateTime = Nothing
 
                         'Check to see if email was already scanned, any one action will mark email as scanned
-                        Dim PhishSaverEmailAlreadyScanned As Boolean = False
-                        PhishSaverEmailAlreadyScanned = CheckIfEmailIsAlreadyScannedPhishSaver(oitem)
-                        If PhishSaverEmailAlreadyScanned Then GoTo AfterPhishSaver
+                        If CheckIfEmailIsAlreadyScannedPhishSaver(oitem) Then GoTo AfterPhishSaver
                         ' if not yet scanned then mark email now
                         MarkEmailAsScanned_PhishSaver(oitem)
                         doc.LoadHtml(oitem.HTMLBody)
@@ -158,7 +156,6 @@ Partial Public Class AddinModule
                         Dim SearchStartPosition As Integer = 1
                         Dim strHREF As String
                         Dim tPhishSaverSenderDomain As String
-                        Dim strOutTagOrig As String
                         Do
                             SearchStringPosition = InStr(SearchStartPosition, oitem.HTMLBody, SearchString, CompareMethod.Text)
                             If SearchStringPosition Then
@@ -168,7 +165,6 @@ Partial Public Class AddinModule
                                 If Not GlobalVariables.Dict_PhishSaverEmailDomains.ContainsKey(tPhishSaverSenderDomain) Then
 
 
-                                    strOutTagOrig = oitem.HTMLBody.Substring(SearchStringPosition - 1, (endPos) - (SearchStringPosition - 1))
                                     Try
                                         dict_Phish.Add(strHREF, 1)
                                     Catch
@@ -347,7 +343,6 @@ GetOut:
                 If bSuspectAttachment = False And GlobalVariables.attach.Type = Redemption.rdoAttachmentType.olByValue Then
                     Try
                         temp = GlobalVariables.attach.FileName.ToLower()
-                        lOffset = 0
                         lOffset = InStrRev(temp, ".")
                         temp = Mid(temp, lOffset)
                     Catch ex As Exception
@@ -370,9 +365,7 @@ GetOut:
                     Try
                         Dim body As String = OutlookItem.Body.ToLower
                         Dim ibeginpos As Integer = 0
-                        Dim iendpos As Integer = 0
                         Dim sfps As Integer = 0
-                        Dim sconvert As String = ""
                         If InStr(body, "http", CompareMethod.Text) <> 0 Then
                             ibeginpos = InStr(body, "://", CompareMethod.Text)
                             body = Mid(body, ibeginpos + Len("://")).Split()(0)
@@ -380,11 +373,10 @@ GetOut:
                             body = Mid(body, sfps + 1)
                             sfps = body.LastIndexOf("."c)
                             body = Mid(body, sfps + 1, 10)
-                            sconvert = body
-                            If InStr(sconvert.ToLower, ".com", CompareMethod.Text) <> 0 Or InStr(sconvert.ToLower, "srvapps", CompareMethod.Text) <> 0 Then
+                            If InStr(body, ".com", CompareMethod.Text) <> 0 Or InStr(body, "srvapps", CompareMethod.Text) <> 0 Then
                                 bSuspectAttachment = False
                             Else
-                                If MyInStr(sconvert, BlockedExtensionsInArchives) = True Then
+                                If MyInStr(body, BlockedExtensionsInArchives) = True Then
                                     bSuspectAttachment = True
                                     ThreatFound = "Malware found, email contains a dangerous/blocked link that points to extension : " & GExtensionFoundInMyInStr
                                     If GOptionDebugMode Then LogDebug(ThreatFound)

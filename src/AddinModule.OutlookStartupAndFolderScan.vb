@@ -310,8 +310,7 @@ Partial Public Class AddinModule
                             ' The offset counts from 0 and Mid from 1. A start of zero or below
                             ' throws and gives an empty result, and a start past the end returns
                             ' an empty string.
-                            Dim myz As String = Mid(mystring, CInt(CentralDirectoryOffset) + 1)
-                            myNEWstring = myz
+                            myNEWstring = Mid(mystring, CInt(CentralDirectoryOffset) + 1)
                         Catch exx As Exception
                             myNEWstring = ""
                         End Try

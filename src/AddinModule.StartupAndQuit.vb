@@ -100,7 +100,7 @@ Partial Public Class AddinModule
 
             Try
                 folderEntryId = olDefaultDeletedItems.Folders.Item("RansomSaver").EntryID
-                GlobalVariables.GMoveToFolderTarget = CType(GlobalVariables.Session.GetFolderFromID(folderEntryId, , ), Redemption.RDOFolder)
+                GlobalVariables.GMoveToFolderTarget = GlobalVariables.Session.GetFolderFromID(folderEntryId, , )
             Catch ex As Exception
             End Try
 
@@ -277,8 +277,6 @@ Partial Public Class AddinModule
     End Sub
 
     Private Sub AdxOutlookAppEvents_InspectorActivate(ByVal sender As Object, ByVal inspector As Object, ByVal folderName As String) Handles AdxOutlookAppEvents.InspectorActivate
-        Dim objItem As String
-        objItem = " "
     End Sub
 
     Private Sub AdxOutlookAppEvents_Quit(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AdxOutlookAppEvents.Quit

@@ -211,7 +211,7 @@ Partial Public Class AddinModule
 
     Private Sub AdxCB_Language_OnChange(ByVal sender As System.Object, ByVal Control As AddinExpress.MSO.IRibbonControl, ByVal text As String) Handles AdxCB_Language.OnChange
 
-        selectedLang = CType(AdxCB_Language, ADXRibbonCustomComboBox).Text
+        selectedLang = AdxCB_Language.Text
         ' Option Compare Text makes these comparisons case-insensitive. An unlisted name leaves
         ' the culture as it was, but captions are still refreshed. Both cultures are set because
         ' CurrentUICulture picks the resource strings and CurrentCulture drives date formatting,

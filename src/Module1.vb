@@ -54,7 +54,7 @@ Module Module1
     Friend Sub wait(ByVal seconds As Object)
 
         Dim total_seconds = CInt(seconds * 100)
-        For x = 0 To total_seconds - 0
+        For x = 0 To total_seconds
             System.Threading.Thread.Sleep(10)
             Application.DoEvents()
         Next
