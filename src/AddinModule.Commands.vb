@@ -13,7 +13,7 @@ Imports System.Threading.Thread
 Partial Public Class AddinModule
     Inherits AddinExpress.MSO.ADXAddinModule
 
-#Region "Global Variables"
+#Region "Archive file names"
     ''' <summary>
     ''' Reads the file name from the last 320 bytes of the archive data. An even-length array
     ''' contributes only its even indices, and an odd-length one contributes every byte. Bytes below

@@ -255,7 +255,7 @@ GetOut:
 
 
 #End Region
-#Region "GlobalVariables.Session Check Attachments"
+#Region "Check Attachments"
     '== This method checks all of the attachments in the item =====================
     '== It uses the .AsText property of the attachment - which is rather unique
     Private Function CheckAndClean(ByVal OutlookItem As Outlook.MailItem, ByVal ShowNotify As Boolean) As Boolean

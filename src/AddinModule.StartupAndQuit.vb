@@ -21,7 +21,7 @@ Partial Public Class AddinModule
                 GlobalVariables.GOptionDeleteAttachment = GetSetting(My.Application.Info.AssemblyName, "Options", "DeleteAttachment", "").ToLower
             End If
         Catch ex As Exception
-            MsgBox("AM_AddinStartupComplete - " + ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AddinStartupComplete - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
 
         Try
@@ -32,7 +32,7 @@ Partial Public Class AddinModule
                 GlobalVariables.GOptionsDoNotScanInDeletedItems = GetSetting(My.Application.Info.AssemblyName, "Options", "DoNotScanInDeletedItems", "").ToLower
             End If
         Catch ex As Exception
-            MsgBox("AM_AddinStartupComplete - " + ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AddinStartupComplete - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
         Try
             If Len(GetSetting(My.Application.Info.AssemblyName, "Options", "DeleteEmail", "")) = 0 Then
@@ -42,7 +42,7 @@ Partial Public Class AddinModule
                 GlobalVariables.GOptionDeleteEmail = GetSetting(My.Application.Info.AssemblyName, "Options", "DeleteEmail", "").ToLower
             End If
         Catch ex As Exception
-            MsgBox("AM_AddinStartupComplete - " + ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AddinStartupComplete - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
 
         Try
@@ -53,7 +53,7 @@ Partial Public Class AddinModule
                 GlobalVariables.GScanHTMLLinks = GetSetting(My.Application.Info.AssemblyName, "Options", "ScanHTMLLinks", "").ToLower
             End If
         Catch ex As Exception
-            MsgBox("AM_AddinStartupComplete - " + ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AddinStartupComplete - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
 
         Try
@@ -64,7 +64,7 @@ Partial Public Class AddinModule
                 GlobalVariables.GNestedZipRarAsRansomWare = GetSetting(My.Application.Info.AssemblyName, "Options", "NestedZipRarAsRansomWare", "").ToLower
             End If
         Catch ex As Exception
-            MsgBox("AM_AddinStartupComplete - " + ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AddinStartupComplete - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
 
 
@@ -76,7 +76,7 @@ Partial Public Class AddinModule
                 GlobalVariables.PhishSaver = GetSetting(My.Application.Info.AssemblyName, "Options", "PhishSaver", "").ToLower
             End If
         Catch ex As Exception
-            MsgBox("AM_AddinStartupComplete - " + ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AddinStartupComplete - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
 
 
@@ -110,7 +110,7 @@ Partial Public Class AddinModule
 
             GlobalVariables.Session.Logoff()
         Catch ex As Exception
-            MsgBox("AM_AddinStartupComplete - " & ex.Message.GetHashCode & "  " & ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AddinStartupComplete - " & ex.Message.GetHashCode & "  " & ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
         If GlobalVariables.GOptionDebugMode Then LogDebug("Run AddinModule_AddinBeginShutdown")
         UpdateProjectPath()
@@ -184,7 +184,7 @@ Partial Public Class AddinModule
                         End Try
 
                     Catch ex As Exception
-                        MsgBox("AM_CheckIfNewVersionAvailable - " + ex.Message, 0, "RansomSaver ")
+                        MsgBox("AM_CheckIfNewVersionAvailable - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
                     End Try
 
                 Else
@@ -290,7 +290,7 @@ Partial Public Class AddinModule
                 ReleaseIfComObject(GlobalVariables.Session)
             End If
         Catch ex As Exception
-            MsgBox("AM_AdxOutlookAppEvents_Quit - " + ex.Message, 0, "RansomSaver ")
+            MsgBox("AM_AdxOutlookAppEvents_Quit - " + ex.Message, MsgBoxStyle.OkOnly, "RansomSaver ")
         End Try
 
         If GlobalVariables.ofrmOptions IsNot Nothing Then

@@ -191,7 +191,7 @@ Partial Public Class AddinModule
 
 #End Region
 
-#Region "PhishSaver2"
+#Region "PhishSaver command bar"
     Private Sub AdxCommandBarButton10_Click(sender As Object) Handles AdxCommandBarButton10.Click
         AddToPhishSaverWhiteList()
     End Sub
@@ -428,7 +428,6 @@ Partial Public Class AddinModule
 
 
 #Region "Add-in Express Automatic Add-in Module Code"
-#Region "Add-in Express Automatic Add-in Module Code"
     <System.Diagnostics.DebuggerNonUserCode()>
     Public Sub New()
         MyBase.New()
@@ -446,7 +445,6 @@ Partial Public Class AddinModule
             MyBase.Dispose(disposing)
         End Try
     End Sub
-#End Region
 #End Region
 
 End Class

@@ -263,7 +263,7 @@ Public Class frmOptions
     ''' </summary>
     Private Sub frmOptions_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
-            MetroLink1.Text = "(c) Fabrikam Software" & Chr(13) & Chr(10) & GVersionAndDate
+            MetroLink1.Text = "(c) Fabrikam Software" & vbCrLf & GVersionAndDate
         Catch ex As Exception
         End Try
 
