@@ -1,4 +1,4 @@
-''' <summary>One test a job of shared/jobs.md, each started as a user starts it in the stand-in Outlook.</summary>
+''' <summary>One test for each thing the add-in does for a user, started as a user starts it in the stand-in Outlook.</summary>
 Public Class JobTests
     Friend Shared Function Zip(ParamArray names As String()) As Byte()
         Using buffer As New MemoryStream()

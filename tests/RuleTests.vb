@@ -1,4 +1,4 @@
-''' <summary>The rules the jobs rest on: what a scan finds, what it skips, and what it does with a find.</summary>
+''' <summary>The rules the add-in's commands rest on: what a scan finds, what it skips, and what it does with a find.</summary>
 Public Class RuleTests
     Private Shared ReadOnly Latin1 As System.Text.Encoding = System.Text.Encoding.GetEncoding(28591)
 
