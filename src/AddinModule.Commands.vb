@@ -85,10 +85,8 @@ Partial Public Class AddinModule
         GCalledFromActionsStr = "Re-Check Email"
         Application.DoEvents()
         If GOptionDebugMode = True Then LogDebug("Run Re-Check Email")
-        Dim SentItemsChanged As Long = 0
         Dim actxplr As Outlook.Explorer = Nothing
         Dim selection As Outlook.Selection = Nothing
-        Dim newMail As Outlook.MailItem = Nothing
 
         actxplr = CurrentInstance.OutlookApp.ActiveExplorer
         If Not actxplr Is Nothing Then
@@ -133,11 +131,9 @@ Partial Public Class AddinModule
                 MsgBox("AM_RecheckEmail - " & ex.Message, MsgBoxStyle.Critical, "RansomSaver")
             End Try
         End If
-        ' These releases run whether or not the Try above caught an exception. newMail is never
-        ' assigned here, so its release is skipped.
+        ' These releases run whether or not the Try above caught an exception.
         If Not actxplr Is Nothing Then ReleaseIfComObject(actxplr)
         If Not selection Is Nothing Then ReleaseIfComObject(selection)
-        If Not newMail Is Nothing Then ReleaseIfComObject(newMail)
     End Sub
 
     Private Sub AdxRibbonForwardEmailForInspection_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles AdxRibbonForwardEmailForInspection.OnClick
@@ -149,7 +145,6 @@ Partial Public Class AddinModule
         If GOptionDebugMode = True Then LogDebug("Run Forward for Inspection")
         Dim actxplr As Outlook.Explorer = Nothing
         Dim selection As Outlook.Selection = Nothing
-        Dim newMail As Outlook.MailItem = Nothing
         actxplr = CurrentInstance.OutlookApp.ActiveExplorer
         If Not actxplr Is Nothing Then
             Try
@@ -208,7 +203,6 @@ Partial Public Class AddinModule
         End If
         If Not actxplr Is Nothing Then ReleaseIfComObject(actxplr)
         If Not selection Is Nothing Then ReleaseIfComObject(selection)
-        If Not newMail Is Nothing Then ReleaseIfComObject(newMail)
     End Sub
 
     Private Sub AdxRibbonButton4_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles AdxRibbonButton4.OnClick
@@ -294,7 +288,6 @@ Partial Public Class AddinModule
             Dim MI As Outlook.MailItem = Nothing
             Dim recip As Outlook.Recipient = Nothing
             Dim EmailAddress As String
-            Dim WhiteListCount As Integer = 0
             Dim SendWhiteListCount As Integer = 0
             Dim DomWhiteListCount As Integer = 0
             Try
@@ -460,7 +453,6 @@ Partial Public Class AddinModule
             Dim outlookNs As Outlook.NameSpace = Nothing
             Dim fldr As Outlook.Folder = Nothing
             Dim items As Outlook.Items = Nothing
-            Dim SendWhiteListCount As Integer = 0
             Dim DomWhiteListCount As Integer = 0
             ' There is no Catch. An exception leaves this function once the Finally has reset the
             ' cursor and released the folder objects.

@@ -95,7 +95,6 @@ Partial Public Class AddinModule
             If oitem2 Is Nothing Then GoTo GetOut
             If oitem2.ReceivedByName Is Nothing = False Then
                 Dim SenderEmailAddresstoprocess As String
-                Dim mailReceivedbyName As String
 
 
                 Try
@@ -219,7 +218,6 @@ AfterPhishSaver:
 
                 If GOptionDebugMode Then LogDebug("Run AdxOutlookAppEvents_ExplorerSelectionChange")
                 SenderEmailAddresstoprocess = oitem2.SenderEmailAddress.ToString
-                mailReceivedbyName = oitem2.ReceivedByName
 
                 If Dict_emails.ContainsKey(SenderEmailAddresstoprocess.ToLower) = False Then
                     If CheckIfEmailIsAlreadyScanned(oitem2) = False Then

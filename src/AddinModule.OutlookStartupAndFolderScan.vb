@@ -369,8 +369,6 @@ theend:
         If GlobalVariables.GOptionDebugMode = True Then LogDebug("Run ScanCurrentFolder")
         Dim count As Long = 0
         Dim myolExp As Microsoft.Office.Interop.Outlook.Explorer = Nothing
-        Dim mys As Microsoft.Office.Interop.Outlook.Selection = Nothing
-        Dim omail As Microsoft.Office.Interop.Outlook.MailItem = Nothing
         With CurrentInstance
             myolExp = .OutlookApp.ActiveExplorer()
             If Not myolExp Is Nothing Then
@@ -464,12 +462,6 @@ theend:
 
         If Not myolExp Is Nothing Then
             ReleaseIfComObject(myolExp)
-        End If
-        If Not mys Is Nothing Then
-            ReleaseIfComObject(mys)
-        End If
-        If Not omail Is Nothing Then
-            ReleaseIfComObject(omail)
         End If
         If count = 0 Then
             GlobalVariables.ofrmProgress.MetroLabel1.Text = My.Resources.LNoFound

@@ -140,8 +140,8 @@ Partial Public Class AddinModule
         Try
             Dim CurrentVersion As String = ""
             Dim WebVersion As String = ""
-            Dim client2 As New System.Net.WebClient
-            WebVersion = client2.DownloadString(GetSetting(My.Application.Info.AssemblyName, "Options", "UpdateCheckUrl", "https://updates.vendor.example/CheckUpdates1.asp") & "?Value1=&Value2=1&Value3=" & GlobalVariables.GVersionDateString & "&Value4=4")
+            Dim versionClient As New System.Net.WebClient
+            WebVersion = versionClient.DownloadString(GetSetting(My.Application.Info.AssemblyName, "Options", "UpdateCheckUrl", "https://updates.vendor.example/CheckUpdates1.asp") & "?Value1=&Value2=1&Value3=" & GlobalVariables.GVersionDateString & "&Value4=4")
             CurrentVersion = Mid(WebVersion, InStr(WebVersion, "Version:", CompareMethod.Text) + 8)
 
             If (GlobalVariables.GVersionDateString) < CurrentVersion Then

@@ -88,11 +88,11 @@ Partial Public Class AddinModule
                         If omailItemAddress.IndexOf("@") < 0 Then
                             MessageBox.Show(My.Resources.Resources.LNoSenderEmail)
                         Else
-                            Dim fd As Integer = omailItemAddress.IndexOf("@")
-                            Dim sd As Integer = omailItemAddress.IndexOf(".", fd)
-                            If sd < 0 Then sd = omailItemAddress.Length
-                            Dim mydomain As String = omailItemAddress.Substring(fd + 1, sd - 1 - fd)
-                            Dim senderdomain As String = omailItemAddress.Substring(fd + 1)
+                            Dim atIndex As Integer = omailItemAddress.IndexOf("@")
+                            Dim dotIndex As Integer = omailItemAddress.IndexOf(".", atIndex)
+                            If dotIndex < 0 Then dotIndex = omailItemAddress.Length
+                            Dim mydomain As String = omailItemAddress.Substring(atIndex + 1, dotIndex - 1 - atIndex)
+                            Dim senderdomain As String = omailItemAddress.Substring(atIndex + 1)
 
                             '------------------ PhishSaver exclusions List -------------------------
                             If (PhishSaverExcludedDomains.ContainsKey(mydomain.ToLower) OrElse PhishSaverExcludedDomains.ContainsKey(mydomain.ToLower & ".")) Then
@@ -326,7 +326,7 @@ Partial Public Class AddinModule
                             Dim bindex As Integer = MyBodyFormated.LastIndexOf("<!--withLinks ") + 14
                             Dim eIndex As Integer = MyBodyFormated.IndexOf(" EndOfWithLinks -->")
                             Dim MyInitialMessage As String = MyBodyFormated.Substring(bindex, eIndex - bindex)
-                            Dim MyNewSTringTemp As String = MyBodyFormated.Substring(0, eIndex + 19)
+                            Dim MyTextToReplace As String = MyBodyFormated.Substring(0, eIndex + 19)
                             MyInitialMessage = (MyInitialMessage.Replace("<!- -", "<!--"))
                             MyInitialMessage = MyInitialMessage.Replace("- ->", "-->")
                             ' 19 is the length of " EndOfWithLinks -->", so the substring starts
@@ -343,7 +343,7 @@ Partial Public Class AddinModule
                             ' Everything up to and including the closing marker is replaced by the
                             ' restored original. The text that followed it is then put back wrapped
                             ' as the new withNoLinks block.
-                            MyBodyFormated = MyBodyFormated.Replace(MyNewSTringTemp, MyInitialMessage)
+                            MyBodyFormated = MyBodyFormated.Replace(MyTextToReplace, MyInitialMessage)
                             MyBodyFormated = MyBodyFormated.Substring(0, MyInitialMessage.Length) & ReplacedMessage
                             ' The edited inner HTML goes back into the full HTMLBody by plain text
                             ' replacement, so MyBodyOrig must still occur there unchanged. Save is

@@ -112,10 +112,10 @@ Module Module1
     ''' </summary>
     Friend Function MyInStr(ByVal myString As String, array As String()) As Boolean
         GlobalVariables.GExtensionFoundInMyInStr = ""
-        For Each sub_array In array
+        For Each extension In array
 
-            If myString.Contains(sub_array) Then
-                GlobalVariables.GExtensionFoundInMyInStr = sub_array
+            If myString.Contains(extension) Then
+                GlobalVariables.GExtensionFoundInMyInStr = extension
                 Return True
             Else
 
@@ -132,10 +132,10 @@ Module Module1
         myString = CleanseData(myString)
 
         GlobalVariables.GExtensionFoundInMyInStr = ""
-        For Each sub_array In array
-            found_it = myString.IndexOf(sub_array, StringComparison.OrdinalIgnoreCase) 'Perform a CaseInsensitive Search
+        For Each extension In array
+            found_it = myString.IndexOf(extension, StringComparison.OrdinalIgnoreCase) 'Perform a CaseInsensitive Search
             If found_it >= 0 Then
-                GlobalVariables.GExtensionFoundInMyInStr = sub_array
+                GlobalVariables.GExtensionFoundInMyInStr = extension
                 Return True
             Else
 
