@@ -12,7 +12,6 @@ Imports AddinExpress.MSO
 Partial Public Class AddinModule
     Inherits AddinExpress.MSO.ADXAddinModule
 
-    'Required by the Visual Studio Component Designer
 
 #Region "Whitelist"
     ''' <summary>
